@@ -1,0 +1,242 @@
+Partial Class KMU702
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents U54_02 As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents U52_04 As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Grid1 As System.Windows.Forms.DataGrid
+    Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
+    Friend WithEvents btnUL As System.Windows.Forms.MenuItem
+    Friend WithEvents btnExit As System.Windows.Forms.MenuItem
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents RowIndex As System.Windows.Forms.Label
+    Friend WithEvents U54_02A As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents btnRe As System.Windows.Forms.PictureBox
+    Friend WithEvents btnOpWin As System.Windows.Forms.PictureBox
+    Friend WithEvents U52_01 As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(KMU702))
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.U54_02 = New System.Windows.Forms.TextBox
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.U52_04 = New System.Windows.Forms.TextBox
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.Grid1 = New System.Windows.Forms.DataGrid
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        Me.MainMenu1 = New System.Windows.Forms.MainMenu
+        Me.btnExit = New System.Windows.Forms.MenuItem
+        Me.btnUL = New System.Windows.Forms.MenuItem
+        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar
+        Me.ListBox1 = New System.Windows.Forms.ListBox
+        Me.RowIndex = New System.Windows.Forms.Label
+        Me.U54_02A = New System.Windows.Forms.TextBox
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.Label6 = New System.Windows.Forms.Label
+        Me.btnRe = New System.Windows.Forms.PictureBox
+        Me.btnOpWin = New System.Windows.Forms.PictureBox
+        Me.U52_01 = New System.Windows.Forms.TextBox
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.Label1.Location = New System.Drawing.Point(0, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(240, 24)
+        Me.Label1.Text = "儲位庫存檢視表"
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'Label2
+        '
+        Me.Label2.BackColor = System.Drawing.SystemColors.HotTrack
+        Me.Label2.Enabled = False
+        Me.Label2.Location = New System.Drawing.Point(8, 24)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(224, 2)
+        '
+        'U54_02
+        '
+        Me.U54_02.BackColor = System.Drawing.Color.White
+        Me.U54_02.Location = New System.Drawing.Point(76, 29)
+        Me.U54_02.Name = "U54_02"
+        Me.U54_02.Size = New System.Drawing.Size(89, 21)
+        Me.U54_02.TabIndex = 6
+        '
+        'Label4
+        '
+        Me.Label4.Location = New System.Drawing.Point(12, 31)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(68, 20)
+        Me.Label4.Text = "輸入儲位"
+        Me.Label4.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'U52_04
+        '
+        Me.U52_04.Anchor = (System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left)
+        Me.U52_04.Location = New System.Drawing.Point(68, 244)
+        Me.U52_04.Name = "U52_04"
+        Me.U52_04.Size = New System.Drawing.Size(103, 21)
+        Me.U52_04.TabIndex = 9
+        '
+        'Label3
+        '
+        Me.Label3.Anchor = (System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left)
+        Me.Label3.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.Label3.ForeColor = System.Drawing.Color.Maroon
+        Me.Label3.Location = New System.Drawing.Point(68, 223)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(90, 20)
+        Me.Label3.Text = "新增品項"
+        Me.Label3.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'Grid1
+        '
+        Me.Grid1.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.Grid1.Location = New System.Drawing.Point(-1, 79)
+        Me.Grid1.Name = "Grid1"
+        Me.Grid1.RowHeadersVisible = False
+        Me.Grid1.Size = New System.Drawing.Size(240, 141)
+        Me.Grid1.TabIndex = 11
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PictureBox1.Image = CType(resources.GetObject("PictureBox1.Image"), System.Drawing.Image)
+        Me.PictureBox1.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.Size = New System.Drawing.Size(240, 268)
+        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        '
+        'MainMenu1
+        '
+        Me.MainMenu1.MenuItems.Add(Me.btnExit)
+        Me.MainMenu1.MenuItems.Add(Me.btnUL)
+        '
+        'btnExit
+        '
+        Me.btnExit.Text = "離開"
+        '
+        'btnUL
+        '
+        Me.btnUL.Text = "上傳資料"
+        '
+        'ProgressBar1
+        '
+        Me.ProgressBar1.Location = New System.Drawing.Point(33, 138)
+        Me.ProgressBar1.Name = "ProgressBar1"
+        Me.ProgressBar1.Size = New System.Drawing.Size(170, 20)
+        Me.ProgressBar1.Value = 1
+        Me.ProgressBar1.Visible = False
+        '
+        'ListBox1
+        '
+        Me.ListBox1.Location = New System.Drawing.Point(3, 29)
+        Me.ListBox1.Name = "ListBox1"
+        Me.ListBox1.Size = New System.Drawing.Size(28, 44)
+        Me.ListBox1.TabIndex = 73
+        Me.ListBox1.Visible = False
+        '
+        'RowIndex
+        '
+        Me.RowIndex.Enabled = False
+        Me.RowIndex.Location = New System.Drawing.Point(226, 0)
+        Me.RowIndex.Name = "RowIndex"
+        Me.RowIndex.Size = New System.Drawing.Size(16, 20)
+        Me.RowIndex.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.RowIndex.Visible = False
+        '
+        'U54_02A
+        '
+        Me.U54_02A.BackColor = System.Drawing.Color.Gainsboro
+        Me.U54_02A.Location = New System.Drawing.Point(76, 54)
+        Me.U54_02A.Name = "U54_02A"
+        Me.U54_02A.ReadOnly = True
+        Me.U54_02A.Size = New System.Drawing.Size(89, 21)
+        Me.U54_02A.TabIndex = 75
+        '
+        'Label5
+        '
+        Me.Label5.Location = New System.Drawing.Point(12, 56)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(68, 20)
+        Me.Label5.Text = "目前儲位"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'Label6
+        '
+        Me.Label6.Anchor = (System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left)
+        Me.Label6.Location = New System.Drawing.Point(15, 247)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(68, 20)
+        Me.Label6.Text = "條碼"
+        Me.Label6.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'btnRe
+        '
+        Me.btnRe.Image = CType(resources.GetObject("btnRe.Image"), System.Drawing.Image)
+        Me.btnRe.Location = New System.Drawing.Point(210, 52)
+        Me.btnRe.Name = "btnRe"
+        Me.btnRe.Size = New System.Drawing.Size(24, 24)
+        Me.btnRe.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        '
+        'btnOpWin
+        '
+        Me.btnOpWin.Anchor = (System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left)
+        Me.btnOpWin.Image = CType(resources.GetObject("btnOpWin.Image"), System.Drawing.Image)
+        Me.btnOpWin.Location = New System.Drawing.Point(174, 241)
+        Me.btnOpWin.Name = "btnOpWin"
+        Me.btnOpWin.Size = New System.Drawing.Size(24, 24)
+        Me.btnOpWin.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        '
+        'U52_01
+        '
+        Me.U52_01.Location = New System.Drawing.Point(204, 244)
+        Me.U52_01.Name = "U52_01"
+        Me.U52_01.ReadOnly = True
+        Me.U52_01.Size = New System.Drawing.Size(10, 21)
+        Me.U52_01.TabIndex = 86
+        Me.U52_01.Visible = False
+        '
+        'KMU702
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(240, 268)
+        Me.Controls.Add(Me.U52_01)
+        Me.Controls.Add(Me.btnOpWin)
+        Me.Controls.Add(Me.btnRe)
+        Me.Controls.Add(Me.U52_04)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.U54_02A)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.U54_02)
+        Me.Controls.Add(Me.RowIndex)
+        Me.Controls.Add(Me.ProgressBar1)
+        Me.Controls.Add(Me.Grid1)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.ListBox1)
+        Me.KeyPreview = True
+        Me.Menu = Me.MainMenu1
+        Me.Name = "KMU702"
+        Me.Text = "KMJ702"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class
