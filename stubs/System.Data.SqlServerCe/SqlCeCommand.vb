@@ -129,7 +129,7 @@ Public Class SqlCeDataReader
             If inner.IsDBNull(i) Then Return DBNull.Value
             Dim declared As String = inner.GetDataTypeName(i).ToLowerInvariant()
             If declared.StartsWith("datetime") Then Return Date.Parse(inner.GetString(i), CultureInfo.InvariantCulture)
-            If declared.StartsWith("dec") Then Return Convert.ToDecimal(inner.GetString(i), CultureInfo.InvariantCulture)
+            If declared.StartsWith("dec") Then Return Convert.ToDecimal(inner.GetValue(i), CultureInfo.InvariantCulture)
             Return inner.GetValue(i)
         End Get
     End Property

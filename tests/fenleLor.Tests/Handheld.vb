@@ -46,7 +46,16 @@ Public NotInheritable Class Handheld
 
     ''' <summary>Runs a statement on the handheld's database.</summary>
     Public Shared Sub Local(ByVal sql As String, ByVal ParamArray values() As String)
-        Using cn As New SqlCeConnection(fenleLor.DataModule.ConnectStringCe())
+        Run(fenleLor.DataModule.ConnectStringCe(), sql, values)
+    End Sub
+
+    ''' <summary>The rows of a query on the handheld's database, as Query gives them.</summary>
+    Public Shared Function LocalRows(ByVal sql As String) As String
+        Return Query(fenleLor.DataModule.ConnectStringCe(), sql)
+    End Function
+
+    Public Shared Sub Run(ByVal connectionString As String, ByVal sql As String, ByVal ParamArray values() As String)
+        Using cn As New SqlCeConnection(connectionString)
             cn.Open()
             Using cmd As New SqlCeCommand(sql, cn)
                 For i As Integer = 0 To values.Length - 1
@@ -57,14 +66,18 @@ Public NotInheritable Class Handheld
         End Using
     End Sub
 
-    ''' <summary>The first column of a query's rows on the handheld's database, joined with ",".</summary>
-    Public Shared Function LocalRows(ByVal sql As String) As String
+    ''' <summary>A query's rows, their columns joined with " " and the rows with ",".</summary>
+    Public Shared Function Query(ByVal connectionString As String, ByVal sql As String) As String
         Dim rows As New List(Of String)
-        Using cn As New SqlCeConnection(fenleLor.DataModule.ConnectStringCe())
+        Using cn As New SqlCeConnection(connectionString)
             cn.Open()
             Using reader As SqlCeDataReader = New SqlCeCommand(sql, cn).ExecuteReader()
                 While reader.Read()
-                    rows.Add(reader(0).ToString())
+                    Dim fields As New List(Of String)
+                    For i As Integer = 0 To reader.FieldCount - 1
+                        fields.Add(Convert.ToString(reader(i), Globalization.CultureInfo.InvariantCulture))
+                    Next
+                    rows.Add(String.Join(" ", fields))
                 End While
             End Using
         End Using
