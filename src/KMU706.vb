@@ -200,6 +200,7 @@ Public Class KMU706
                 For I = 0 To CType(Grid1.DataSource, DataTable).Rows.Count - 1
                     Call LoadI08(Grid1.Item(I, 1).ToString.Trim)
                 Next
+                RefreshGrid()
                 Me.Enabled = True
             End If
             request.Button2.Text = "確定"
