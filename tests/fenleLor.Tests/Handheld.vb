@@ -13,6 +13,8 @@ Public NotInheritable Class Handheld
     Private Const Wait As Integer = 30
 
     Private ReadOnly ui As Thread
+    ''' <summary>What a step posted to the program threw: Mono keeps it from showing.</summary>
+    Private failure As Exception
     ''' <summary>Windows left by an earlier run, which this one leaves alone.</summary>
     Private earlier As List(Of Form)
 
@@ -127,29 +129,52 @@ Public NotInheritable Class Handheld
                 Sync(found)
                 Return found
             End If
+            If failure IsNot Nothing Then Throw New InvalidOperationException("the program failed", failure)
             If Now > limit Then Throw New TimeoutException(typeName & " did not open; open: " & String.Join(", ", OpenForms().Select(Function(f) f.GetType().Name)))
             Thread.Sleep(50)
         Loop
     End Function
 
-    ''' <summary>Waits until the window has closed.</summary>
+    ''' <summary>Waits until the window has closed and what it was opened from has gone on to its end or its next dialog.</summary>
     Public Sub WaitClosed(ByVal form As Form)
         Dim limit As Date = Now.AddSeconds(Wait)
-        While OpenForms().Contains(form)
+        While OpenForms().Contains(form) OrElse form.Modal
             If Now > limit Then Throw New TimeoutException(form.GetType().Name & " did not close")
             Thread.Sleep(50)
         End While
+        Dim other As Form = OpenForms().LastOrDefault()
+        If other IsNot Nothing Then Sync(other)
     End Sub
 
     ''' <summary>Returns once the program has done what was asked of it before, or waits in a dialog.</summary>
     Public Sub Sync(ByVal target As Control)
-        target.Invoke(New Action(Sub()
-                             End Sub))
+        While Not Read(target, AddressOf Idle)
+            Thread.Sleep(20)
+        End While
     End Sub
+
+    ''' <summary>
+    ''' True when the program's thread takes this request from a message loop rather than from the
+    ''' middle of one of the program's own steps (Mono's X11 driver can pump messages there).
+    ''' </summary>
+    Private Shared Function Idle() As Boolean
+        For Each frame As StackFrame In New StackTrace().GetFrames()
+            Dim method As MethodBase = frame.GetMethod()
+            If method.Name = "RunLoop" AndAlso method.DeclaringType Is GetType(Application) Then Return True
+            If method.DeclaringType IsNot Nothing AndAlso method.DeclaringType.Assembly Is GetType(fenleLor.Form1).Assembly Then Return False
+        Next
+        Return True
+    End Function
 
     ''' <summary>Runs a step on the program's thread and returns at once: a step that opens a dialog waits there for its answer.</summary>
     Public Sub Post(ByVal target As Control, ByVal action As Action)
-        target.BeginInvoke(action)
+        target.BeginInvoke(New Action(Sub()
+                                          Try
+                                              action()
+                                          Catch ex As Exception
+                                              failure = ex
+                                          End Try
+                                      End Sub))
     End Sub
 
     ''' <summary>Reads something off a window on the program's thread.</summary>
