@@ -1,23 +1,15 @@
 ''' <summary>Bins by product (KMU701), by location (KMU702) and bin transfer (KMU705) against the test's own server.</summary>
 Public Class BinJobs
-    Private Shared ReadOnly Clerk() As String = {"U001", "王小明", "1234"}
-
     ''' <summary>Two products on the handheld; on the server, bins of company A, branch 1 (and one of branch 2).</summary>
     Private Shared Function Start(ByVal central As Central) As Handheld
         central.Exec("insert U15 values ('A','1','P001','A-01','2026-12-01 09:00:00','U009','2026-12-01 09:00:00')," &
                      "('A','1','P001','A-02','2026-12-02 09:00:00','U009','2026-12-02 09:00:00')," &
                      "('A','1','P002','A-01','2026-12-03 09:00:00','U009','2026-12-03 09:00:00')," &
                      "('A','2','P001','A-03','2026-12-04 09:00:00','U009','2026-12-04 09:00:00')")
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Handheld.Local("insert U52 (U52_01,U52_02,U52_04,U52_07) values ('P001','綠茶','4710001','C1'),('P002','紅茶','4710002','C2'),('P003','咖啡','4710003','C3')")
         central.Serve()
         Return New Handheld
-    End Function
-
-    Private Shared Function Open(Of T As Form)(ByVal app As Handheld, ByVal button As Func(Of fenleLor.Form1, Button)) As T
-        Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
-        app.Click(button(menu))
-        Return app.WaitFor(Of T)()
     End Function
 
     ''' <summary>The six bin boxes of KMU701, each as its bin and tick (Y or N), empty boxes left out.</summary>
@@ -25,15 +17,10 @@ Public Class BinJobs
         Return app.Read(form, Function() String.Join(",", {form.U54_02A, form.U54_02B, form.U54_02C, form.U54_02D, form.U54_02E, form.U54_02F}.Zip({form.U54_02A_chk, form.U54_02B_chk, form.U54_02C_chk, form.U54_02D_chk, form.U54_02E_chk, form.U54_02F_chk}, Function(box, tick) box.Text & If(tick.Checked, " Y", " N")).Where(Function(s) s.Trim <> "N")))
     End Function
 
-    ''' <summary>A grid's rows, each as the values of the named columns.</summary>
-    Private Shared Function Grid(ByVal app As Handheld, ByVal grid1 As DataGrid, ByVal ParamArray columns() As String) As String
-        Return app.Read(grid1, Function() String.Join(",", CType(grid1.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", columns.Select(Function(c) r(c).ToString())))))
-    End Function
-
     <Fact>
     Public Sub BinsByProductAreDownloadedEditedAndUploaded()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU701 = Open(Of fenleLor.KMU701)(app, Function(m) m.KMU701)
+            Dim form As fenleLor.KMU701 = app.Open(Of fenleLor.KMU701)(Function(m) m.KMU701)
             app.Scan(form.U52_04, "4719999")
             Assert.Equal("查無該條碼品項!!", app.Message())
             app.Scan(form.U52_04, "4710001")
@@ -61,14 +48,14 @@ Public Class BinJobs
             Assert.Equal("儲位資料上傳完成!!", app.Message())
             Assert.Equal("P001 A-01 U009,P001 B-09 U001", central.Rows("select U15_01,U15_02,U15_96 from U15 where U15_00A='1' and U15_01='P001' order by U15_02"))
             Assert.Equal("0 0", Handheld.LocalRows("select count(*),(select count(*) from U52A) from U54"))
-            Assert.Equal(",", Bins(app, form) & "," & Grid(app, form.Grid1, "U52_01"))
+            Assert.Equal(",", Bins(app, form) & "," & app.Rows(form.Grid1, "U52_01"))
         End Using
     End Sub
 
     <Fact>
     Public Sub BinsByProductFailingUploadKeepsBothSidesAsTheyWere()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU701 = Open(Of fenleLor.KMU701)(app, Function(m) m.KMU701)
+            Dim form As fenleLor.KMU701 = app.Open(Of fenleLor.KMU701)(Function(m) m.KMU701)
             app.Scan(form.U52_04, "4710001")
             app.Scan(form.U54_02, "B-09")
             app.Click(form.U54_02C_chk)
@@ -90,59 +77,54 @@ Public Class BinJobs
     <Fact>
     Public Sub BinsByLocationAreDownloadedEditedAndUploaded()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU702 = Open(Of fenleLor.KMU702)(app, Function(m) m.KMU702)
+            Dim form As fenleLor.KMU702 = app.Open(Of fenleLor.KMU702)(Function(m) m.KMU702)
             app.Scan(form.U52_04, "4710003")
             Assert.Equal("儲位不可空白!!", app.Message())
             app.Scan(form.U54_02, "a-01")
             app.Sync(form)
             Assert.Equal("A-01", app.Read(form, Function() form.U54_02A.Text))
-            Assert.Equal("V P001 0,V P002 0", Grid(app, form.Grid1, "U54_chk", "U54_01", "U54_new"))
+            Assert.Equal("V P001 0,V P002 0", app.Rows(form.Grid1, "U54_chk", "U54_01", "U54_new"))
 
             app.Scan(form.U52_04, "4710002")
             Assert.Equal("該品項已存在!!", app.Message())
             app.Scan(form.U52_04, "4710003")
             app.Tap(form.Grid1, 0, 1)
             app.Sync(form)
-            Assert.Equal(" P001 0,V P002 0,V P003 1", Grid(app, form.Grid1, "U54_chk", "U54_01", "U54_new"))
+            Assert.Equal(" P001 0,V P002 0,V P003 1", app.Rows(form.Grid1, "U54_chk", "U54_01", "U54_new"))
 
             app.Click(form.btnUL, form)
             Assert.Equal("確定要上傳儲位資料?", app.Confirm(True))
             Assert.Equal("儲位資料上傳完成!!", app.Message())
             Assert.Equal("P002,P003", central.Rows("select U15_01 from U15 where U15_00A='1' and U15_02='A-01' order by U15_01"))
             Assert.Equal("0", Handheld.LocalRows("select count(*) from U54A"))
-            Assert.Equal("", Grid(app, form.Grid1, "U54_01"))
+            Assert.Equal("", app.Rows(form.Grid1, "U54_01"))
         End Using
     End Sub
 
     <Fact>
     Public Sub BinsByLocationPickListAndRereading()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU702 = Open(Of fenleLor.KMU702)(app, Function(m) m.KMU702)
+            Dim form As fenleLor.KMU702 = app.Open(Of fenleLor.KMU702)(Function(m) m.KMU702)
             app.Scan(form.U54_02, "A-02")
             app.Click(form.btnOpWin)
-            Dim pick As fenleLor.openwin = app.WaitFor(Of fenleLor.openwin)()
-            app.Click(pick.btnQry)
-            app.Tap(pick.Grid1, 1, 1)
-            app.Tap(pick.Grid1, 2, 1)
-            app.Click(pick.btnY, pick)
-            app.WaitClosed(pick)
+            app.Pick(1, 2)
             app.Sync(form)
-            Assert.Equal("V P001 0,V P002 1,V P003 1", Grid(app, form.Grid1, "U54_chk", "U54_01", "U54_new"))
+            Assert.Equal("V P001 0,V P002 1,V P003 1", app.Rows(form.Grid1, "U54_chk", "U54_01", "U54_new"))
 
             app.Click(form.btnRe)
             Assert.Equal("是否重新讀取該儲位資料?", app.Confirm(True))
             app.Sync(form)
-            Assert.Equal("V P001 0", Grid(app, form.Grid1, "U54_chk", "U54_01", "U54_new"))
+            Assert.Equal("V P001 0", app.Rows(form.Grid1, "U54_chk", "U54_01", "U54_new"))
         End Using
     End Sub
 
     <Fact>
     Public Sub BinTransferMovesTheTickedItems()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU705 = Open(Of fenleLor.KMU705)(app, Function(m) m.KMU705)
+            Dim form As fenleLor.KMU705 = app.Open(Of fenleLor.KMU705)(Function(m) m.KMU705)
             app.Scan(form.U54_02, "a-01")
             app.Sync(form)
-            Assert.Equal(" P001, P002", Grid(app, form.Grid1, "U54_chk", "U54_01"))
+            Assert.Equal(" P001, P002", app.Rows(form.Grid1, "U54_chk", "U54_01"))
             app.Click(form.btnUL, form)
             Assert.Equal("移轉儲位不可空白!!", app.Message())
             app.Scan(form.U54_02B, "a-01")
@@ -154,14 +136,14 @@ Public Class BinJobs
             Assert.Equal("提醒：移轉至C-07，該儲位目前不存在!! 確定要移轉儲位資料?", app.Confirm(True))
             Assert.Equal("儲位資料移轉完成!!", app.Message())
             Assert.Equal("P001 A-01 U009,P001 A-02 U009,P002 C-07 U001", central.Rows("select U15_01,U15_02,U15_96 from U15 where U15_00A='1' order by U15_01,U15_02"))
-            Assert.Equal(" P001", Grid(app, form.Grid1, "U54_chk", "U54_01"))
+            Assert.Equal(" P001", app.Rows(form.Grid1, "U54_chk", "U54_01"))
         End Using
     End Sub
 
     <Fact>
     Public Sub BinTransferFailingPartWayKeepsBothSidesAsTheyWere()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU705 = Open(Of fenleLor.KMU705)(app, Function(m) m.KMU705)
+            Dim form As fenleLor.KMU705 = app.Open(Of fenleLor.KMU705)(Function(m) m.KMU705)
             app.Scan(form.U54_02, "A-01")
             app.Tap(form.Grid1, 0, 1)
             app.Tap(form.Grid1, 1, 1)
@@ -170,7 +152,7 @@ Public Class BinJobs
             Assert.Equal("確定要移轉儲位資料?", app.Confirm(True))
             Assert.Equal("儲位資料移轉失敗!!", app.Message())
             Assert.Equal("P001 A-01,P001 A-02,P002 A-01", central.Rows("select U15_01,U15_02 from U15 where U15_00A='1' order by U15_01,U15_02"))
-            Assert.Equal("V P001,V P002", Grid(app, form.Grid1, "U54_chk", "U54_01"))
+            Assert.Equal("V P001,V P002", app.Rows(form.Grid1, "U54_chk", "U54_01"))
         End Using
     End Sub
 End Class

@@ -11,6 +11,8 @@ Public NotInheritable Class Handheld
     Public Const Database As String = Folder & "/cwmsmb.sdf"
     Public Const Log As String = Folder & "/cwmslog.txt"
     Private Const Wait As Integer = 30
+    ''' <summary>The account most tests sign in with: account, name, password.</summary>
+    Public Shared ReadOnly Clerk() As String = {"U001", "王小明", "1234"}
 
     Private ReadOnly ui As Thread
     ''' <summary>What a step posted to the program threw: Mono keeps it from showing.</summary>
@@ -238,6 +240,29 @@ Public NotInheritable Class Handheld
         WaitClosed(login)
         Return WaitFor(Of fenleLor.Form1)()
     End Function
+
+    ''' <summary>Signs in as the clerk and opens a work window from the main menu's button.</summary>
+    Public Function Open(Of T As Form)(ByVal button As Func(Of fenleLor.Form1, Button)) As T
+        Dim menu As fenleLor.Form1 = SignIn(Clerk(0), Clerk(2))
+        Click(button(menu))
+        Return WaitFor(Of T)()
+    End Function
+
+    ''' <summary>A grid's rows, each as the values of the named columns joined with " ", the rows with ",".</summary>
+    Public Function Rows(ByVal grid As DataGrid, ByVal ParamArray columns() As String) As String
+        Return Read(grid, Function() String.Join(",", CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", columns.Select(Function(c) r(c).ToString())))))
+    End Function
+
+    ''' <summary>In the pick list now open: searches with no filter, ticks the rows and confirms.</summary>
+    Public Sub Pick(ByVal ParamArray rows() As Integer)
+        Dim list As fenleLor.openwin = WaitFor(Of fenleLor.openwin)()
+        Click(list.btnQry)
+        For Each row As Integer In rows
+            Tap(list.Grid1, row, 1)
+        Next
+        Click(list.btnY, list)
+        WaitClosed(list)
+    End Sub
 
     ''' <summary>Closes the program's windows, the last opened first, until its thread ends.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -2,11 +2,9 @@
 
 ''' <summary>The jobs that need only the handheld's own database: sign in, settings, log, initialise, leave, pick list.</summary>
 Public Class LocalJobs
-    Private Shared ReadOnly Clerk() As String = {"U001", "王小明", "1234"}
-
     <Fact>
     Public Sub SignInChecksAccountThenPassword()
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Using app As New Handheld
             Dim login As fenleLor.login = app.WaitFor(Of fenleLor.login)()
             app.Post(login, Sub() login.TextBox1.Text = "NOBODY")
@@ -48,7 +46,7 @@ Public Class LocalJobs
 
     <Fact>
     Public Sub LogIsWrittenWhileSwitchedOnShownAndClearedAfterConfirming()
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Using app As New Handheld
             Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
             app.Click(menu.MenuItem1, menu)
@@ -77,7 +75,7 @@ Public Class LocalJobs
 
     <Fact>
     Public Sub InitialiseDeletesTheDatabaseAfterConfirmingAndSignsInAgain()
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Using app As New Handheld
             Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
             app.Click(menu.MenuItem3, menu)
@@ -98,7 +96,7 @@ Public Class LocalJobs
 
     <Fact>
     Public Sub LeaveClosesTheProgramFromTheMenuAndFromLogin()
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Using app As New Handheld
             Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
             app.Click(menu.BtnExit, menu)
@@ -113,7 +111,7 @@ Public Class LocalJobs
 
     <Fact>
     Public Sub PickListSearchesTicksAndHandsOverProducts()
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Handheld.Local("insert U52 (U52_01,U52_02,U52_04,U52_07) values ('P001','綠茶','4710001','C1'),('P002','紅茶','4710002','C2'),('P003','咖啡','4710003','C3')")
         Using app As New Handheld
             Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
@@ -127,7 +125,7 @@ Public Class LocalJobs
 
             app.Post(pick, Sub() pick.QryValue1.Text = "茶")
             app.Click(pick.btnQry)
-            Assert.Equal("P001,P002", app.Read(pick, Function() String.Join(",", CType(pick.Grid1.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("U52_01")))))
+            Assert.Equal("P001,P002", app.Rows(pick.Grid1, "U52_01"))
             app.Tap(pick.Grid1, 1, 1)
             app.Click(pick.btnY, pick)
             app.WaitClosed(pick)

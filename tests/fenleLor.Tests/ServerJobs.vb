@@ -1,6 +1,5 @@
 ''' <summary>The update jobs against the test's own SQL Server stand-in.</summary>
 Public Class ServerJobs
-    Private Shared ReadOnly Clerk() As String = {"U001", "王小明", "1234"}
     Private Shared ReadOnly Today As String = Date.Today.ToString("yyyy/MM/dd")
 
     ''' <summary>Companies (one of them the head office, 0), accounts with password 1234, branches.</summary>
@@ -39,7 +38,7 @@ Public Class ServerJobs
     Public Sub UpdateAccountsFromSettingsLeavesLocalDataWhenTheServerIsUnreachable()
         Using central As New Central
             Companies(central)
-            Handheld.PrepareDevice(Clerk)
+            Handheld.PrepareDevice(Handheld.Clerk)
             Handheld.Local("update U50 set U50_01='127.0.0.1,1'")
             Using app As New Handheld
                 Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
@@ -92,7 +91,7 @@ Public Class ServerJobs
         Using central As New Central
             central.Exec("insert I04 values ('P001','綠茶','600ml','4710001','DR','Y','P','C101'),('P002','紅茶','600ml','4710002','DR','N','P','C102'),('M001','紙箱','','4710009','PK','N','M','')")
             central.Exec("insert I09 values ('A','P001','Y','瓶','1',1),('A','P001','N','箱','2',24)")
-            Handheld.PrepareDevice(Clerk)
+            Handheld.PrepareDevice(Handheld.Clerk)
             central.Serve()
             Using app As New Handheld
                 Dim settings As fenleLor.KMU700 = OpenSettings(app)
@@ -108,7 +107,7 @@ Public Class ServerJobs
     Public Sub UpdateVendorsTakesOnlyVendors()
         Using central As New Central
             central.Exec("insert V34 values ('1','V001','大同食品股份有限公司','大同食品','2'),('1','C001','好客戶有限公司','好客戶','1')")
-            Handheld.PrepareDevice(Clerk)
+            Handheld.PrepareDevice(Handheld.Clerk)
             central.Serve()
             Using app As New Handheld
                 Dim settings As fenleLor.KMU700 = OpenSettings(app)

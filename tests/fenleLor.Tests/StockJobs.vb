@@ -1,48 +1,27 @@
 ''' <summary>Shelf shortage (KMU703), vendor receiving (KMU704) and picking locations (KMU706) against the test's own server.</summary>
 Public Class StockJobs
-    Private Shared ReadOnly Clerk() As String = {"U001", "王小明", "1234"}
     Private Shared ReadOnly Day As String = Date.Today.ToString("yyMMdd")
 
     ''' <summary>Three products on the handheld (P002's unit is a box of 24 on the server) and two vendors.</summary>
     Private Shared Function Start(ByVal central As Central) As Handheld
         central.Exec("insert I09 values ('A','P001','Y','瓶','1',1),('A','P002','N','瓶','1',1),('A','P002','Y','箱','2',24)")
-        Handheld.PrepareDevice(Clerk)
+        Handheld.PrepareDevice(Handheld.Clerk)
         Handheld.Local("insert U52 values ('P001','綠茶','600ml','4710001','1','瓶','DR','C1','Y'),('P002','紅茶','600ml','4710002','2','箱','DR','C2','N'),('P003','咖啡','200g','4710003','1','包','DR','C3','N')")
         Handheld.Local("insert U53 values ('1','V001','大同食品股份有限公司','大同食品'),('1','V002','統一企業股份有限公司','統一')")
         central.Serve()
         Return New Handheld
     End Function
 
-    Private Shared Function Open(Of T As Form)(ByVal app As Handheld, ByVal button As Func(Of fenleLor.Form1, Button)) As T
-        Dim menu As fenleLor.Form1 = app.SignIn("U001", "1234")
-        app.Click(button(menu))
-        Return app.WaitFor(Of T)()
-    End Function
-
-    Private Shared Function Grid(ByVal app As Handheld, ByVal grid1 As DataGrid, ByVal ParamArray columns() As String) As String
-        Return app.Read(grid1, Function() String.Join(",", CType(grid1.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", columns.Select(Function(c) r(c).ToString())))))
-    End Function
-
-    Private Shared Sub Pick(ByVal app As Handheld, ByVal ParamArray rows() As Integer)
-        Dim pick As fenleLor.openwin = app.WaitFor(Of fenleLor.openwin)()
-        app.Click(pick.btnQry)
-        For Each row As Integer In rows
-            app.Tap(pick.Grid1, row, 1)
-        Next
-        app.Click(pick.btnY, pick)
-        app.WaitClosed(pick)
-    End Sub
-
     <Fact>
     Public Sub ShelfShortageListsItemsAndUploadsThemUnderTheDaysNextBatch()
         Using central As New Central, app As Handheld = Start(central)
             central.Exec("insert U17 (U17_00,U17_01,U17_02,U17_04) values ('A','" & Day & "004','" & Date.Today.ToString("yyyy/MM/dd") & "',1),('A','" & Day & "009','2001/01/01',1)")
-            Dim form As fenleLor.KMU703 = Open(Of fenleLor.KMU703)(app, Function(m) m.KMU703)
+            Dim form As fenleLor.KMU703 = app.Open(Of fenleLor.KMU703)(Function(m) m.KMU703)
             app.Scan(form.U52_04, "4710003")
             app.Click(form.btnCancel, form)
             Assert.Equal("確定要清除缺貨資料?", app.Confirm(True))
             app.Sync(form)
-            Assert.Equal("", Grid(app, form.Grid1, "U52_01"))
+            Assert.Equal("", app.Rows(form.Grid1, "U52_01"))
 
             app.Scan(form.U52_04, "4719999")
             Assert.Equal("查無該條碼品項!!", app.Message())
@@ -50,13 +29,13 @@ Public Class StockJobs
             app.Scan(form.U52_04, "4710001")
             Assert.Equal("該品項已存在!!", app.Message())
             app.Click(form.btnOpWin)
-            Pick(app, 1, 2)
+            app.Pick(1, 2)
             app.Sync(form)
-            Assert.Equal("P001 Y,P002 ,P003 ", Grid(app, form.Grid1, "U52_01", "U52_08"))
+            Assert.Equal("P001 Y,P002 ,P003 ", app.Rows(form.Grid1, "U52_01", "U52_08"))
             app.Tap(form.Grid1, 1, 0)
             Assert.Equal("確定要刪除該品項? [紅茶]", app.Confirm(True))
             app.Sync(form)
-            Assert.Equal("P001,P003", Grid(app, form.Grid1, "U52_01"))
+            Assert.Equal("P001,P003", app.Rows(form.Grid1, "U52_01"))
 
             app.Click(form.btnUL, form)
             Assert.Equal("確定要上傳缺貨資料?", app.Confirm(True))
@@ -64,14 +43,14 @@ Public Class StockJobs
             Assert.Equal(Day & "005 1 1 P001 1 U0012 0 U001," & Day & "005 1 2 P003 1 U0012 0 U001",
                          central.Rows("select U17_01,U17_00A,U17_04,U17_05,U17_07,U17_08,U17_09,U17_96 from U17 where U17_01 like '%005' order by U17_04"))
             Assert.Equal("0", Handheld.LocalRows("select count(*) from U52B"))
-            Assert.Equal("", Grid(app, form.Grid1, "U52_01"))
+            Assert.Equal("", app.Rows(form.Grid1, "U52_01"))
         End Using
     End Sub
 
     <Fact>
     Public Sub ShelfShortageFailingUploadKeepsTheListAndTheDayStartsAt001()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU703 = Open(Of fenleLor.KMU703)(app, Function(m) m.KMU703)
+            Dim form As fenleLor.KMU703 = app.Open(Of fenleLor.KMU703)(Function(m) m.KMU703)
             app.Scan(form.U52_04, "4710001")
             app.Scan(form.U52_04, "4710002")
             ' Another system has written line 2 of today's first batch, without its date.
@@ -94,7 +73,7 @@ Public Class StockJobs
     <Fact>
     Public Sub VendorReceivingCountsItemsAndUploadsLinesAndHeader()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU704 = Open(Of fenleLor.KMU704)(app, Function(m) m.KMU704)
+            Dim form As fenleLor.KMU704 = app.Open(Of fenleLor.KMU704)(Function(m) m.KMU704)
             Assert.Equal("王小明", app.Read(form, Function() form.U56_08.Text))
             app.Scan(form.U56_04, "V999")
             Assert.Equal("查無該廠商代號!!", app.Message())
@@ -113,10 +92,10 @@ Public Class StockJobs
             Assert.Equal("3", app.Read(form, Function() form.U57_52.Text))
             app.Scan(form.U57_52, "4")
             app.Sync(form)
-            Assert.Equal("P002 4,P001 5", Grid(app, form.Grid1, "U52_01", "U57_52"))
+            Assert.Equal("P002 4,P001 5", app.Rows(form.Grid1, "U52_01", "U57_52"))
             app.Tap(form.Grid1, 1, 0)
             app.Sync(form)
-            Assert.Equal("P002 4", Grid(app, form.Grid1, "U52_01", "U57_52"))
+            Assert.Equal("P002 4", app.Rows(form.Grid1, "U52_01", "U57_52"))
 
             app.Click(form.btnUL, form)
             Assert.Equal("確定要上傳點收資料?", app.Confirm(True))
@@ -131,9 +110,9 @@ Public Class StockJobs
     <Fact>
     Public Sub VendorReceivingPickListChangeOfVendorAndFailingUpload()
         Using central As New Central, app As Handheld = Start(central)
-            Dim form As fenleLor.KMU704 = Open(Of fenleLor.KMU704)(app, Function(m) m.KMU704)
+            Dim form As fenleLor.KMU704 = app.Open(Of fenleLor.KMU704)(Function(m) m.KMU704)
             app.Click(form.btnOpWin)
-            Pick(app, 1)
+            app.Pick(1)
             app.Sync(form)
             Assert.Equal("V002 統一", app.Read(form, Function() form.U56_04.Text & " " & form.U56_04A.Text))
             app.Scan(form.U52_04, "4710001")
@@ -160,29 +139,29 @@ Public Class StockJobs
     Public Sub PickingLocationsAreListedRefreshedAndCleared()
         Using central As New Central, app As Handheld = Start(central)
             central.Exec("insert I08 values ('A','1','P001','A-01','01',12),('A','1','P001','A-02','02',6),('A','1','P002','B-01','01',24),('A','2','P002','C-01','01',30)")
-            Dim form As fenleLor.KMU706 = Open(Of fenleLor.KMU706)(app, Function(m) m.KMU706)
+            Dim form As fenleLor.KMU706 = app.Open(Of fenleLor.KMU706)(Function(m) m.KMU706)
             app.Scan(form.U52_04, "4719999")
             Assert.Equal("查無該條碼品項!!", app.Message())
             app.Scan(form.U52_04, "4710001")
             app.Scan(form.U52_04, "4710001")
             Assert.Equal("該品項已存在!!", app.Message())
             app.Click(form.btnOpWin)
-            Pick(app, 1)
+            app.Pick(1)
             app.Sync(form)
             ' Newest first; the two rows of P001 came at the same moment.
-            Assert.StartsWith("P002 B-01,", Grid(app, form.Grid1, "U52_01", "U54_02"))
-            Assert.Equal("P001 A-01,P001 A-02,P002 B-01", String.Join(",", Grid(app, form.Grid1, "U52_01", "U54_02").Split(","c).OrderBy(Function(r) r)))
+            Assert.StartsWith("P002 B-01,", app.Rows(form.Grid1, "U52_01", "U54_02"))
+            Assert.Equal("P001 A-01,P001 A-02,P002 B-01", String.Join(",", app.Rows(form.Grid1, "U52_01", "U54_02").Split(","c).OrderBy(Function(r) r)))
 
             central.Exec("update I08 set I08_02='B-02' where I08_01='P002'")
             app.Click(form.btnRe)
             Assert.Equal("是否重新讀取儲位資料?", app.Confirm(True))
             app.Sync(form)
-            Assert.Contains("P002 B-02", Grid(app, form.Grid1, "U52_01", "U54_02"))
+            Assert.Contains("P002 B-02", app.Rows(form.Grid1, "U52_01", "U54_02"))
 
             app.Click(form.btnCancel, form)
             Assert.Equal("是否清除儲位資料?", app.Confirm(True))
             app.Sync(form)
-            Assert.Equal("", Grid(app, form.Grid1, "U52_01"))
+            Assert.Equal("", app.Rows(form.Grid1, "U52_01"))
         End Using
     End Sub
 End Class
