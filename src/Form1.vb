@@ -22,8 +22,8 @@ Public Class Form1
     'LOGIN相關程式
     Sub CHECUSER()
         Dim login As New login
-        ' ShowDialog blocks until the login form closes, and that form is not disposed here, so
-        ' its controls can still be read below.
+        ' ShowDialog blocks until the login form closes; it is disposed only at the end, so its
+        ' controls can still be read below.
         login.ShowDialog()
         Me.Text = "使用者：" & login.user_name.Text
         ' UserID, UserID2, Inc and U50_00A are hidden labels that hold the session values.
@@ -37,6 +37,7 @@ Public Class Form1
         If login.status.Text.Trim() = "0" Then
             Me.Close()
         End If
+        login.Dispose()
     End Sub
 
     'LOG OUT
@@ -102,6 +103,8 @@ Public Class Form1
             ' Logs in again after the reset, refilling the user labels; status "0" closes the
             ' menu.
             CHECUSER()
+        Else
+            REQUEST.Dispose()
         End If
     End Sub
 

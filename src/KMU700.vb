@@ -91,11 +91,12 @@ Public Class KMU700
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         ' Me. is required here because this local variable shadows the combo box of the same name.
-        Dim U50_00 As String = Me.U50_00.SelectedValue.ToString.Trim
+        Dim U50_00 As String = Convert.ToString(Me.U50_00.SelectedValue).Trim
         ' Read the stored company before the update below; read afterwards, it would always equal
         ' the new value and the branch reload would never run.
         Dim U50_00_1 As String = DataModule.String_ReturnCe("select U50_00 from U50 where 1=1 ")
-        Dim str_U50_00A As String = Me.U50_00A.SelectedValue.ToString.Trim
+        ' A stored value missing from the reloaded list leaves the combo with no selection, saved as "".
+        Dim str_U50_00A As String = Convert.ToString(Me.U50_00A.SelectedValue).Trim
 
 
         '存檔
@@ -160,6 +161,9 @@ Public Class KMU700
                 Me.Enabled = True
             Catch ex As SqlCeException
                 ShowCEErrors(ex)
+                ProgressBar1.Visible = False
+                Me.Enabled = True
+                Exit Sub
             Finally
                 cn_U51.Close()
                 ' This also runs after a SqlCeException, so the local connection is closed and
@@ -358,6 +362,8 @@ Public Class KMU700
             PictureBox1.Invalidate()
         Catch ex As SqlCeException
             ShowCEErrors(ex)
+            ProgressBar1.Visible = False
+            Me.Enabled = True
         Finally
             cn_U51.Close()
             ds.Clear()
@@ -393,11 +399,13 @@ Public Class KMU700
         Try
             cn_U50.Open()
 
-            ' The left join keeps products that have no I09 row with I09_11='Y'. For those, I09_12
-            ' and I09_51 come back null, and ToString turns them into "". A product with more than
-            ' one such I09 row appears more than once, and the unique index on U52_01 rejects the
-            ' repeat. I09_12 is aliased to I04_12 and is read under that name below.
-            Dim da As New SqlDataAdapter("select I04_01,I04_02,I04_03,I04_08,I09_12 I04_12,I04_15,I04_18,I04_22,I09_51 from I04 left join I09 on I09_01=I04_01 and I09_11='Y' where I04_21='P' ", cn_U50)
+            ' The left join keeps products that have no I09 row with I09_11='Y' for the stored
+            ' company. For those, I09_12 and I09_51 come back null, and ToString turns them into "".
+            ' A product with more than one such I09 row appears more than once, and the unique index
+            ' on U52_01 rejects the repeat. I09_12 is aliased to I04_12 and is read under that name
+            ' below.
+            Dim da As New SqlDataAdapter("select I04_01,I04_02,I04_03,I04_08,I09_12 I04_12,I04_15,I04_18,I04_22,I09_51 from I04 left join I09 on I09_01=I04_01 and I09_00=@I09_00 and I09_11='Y' where I04_21='P' ", cn_U50)
+            da.SelectCommand.Parameters.Add("@I09_00", SqlDbType.NVarChar).Value = U50_00
             da.Fill(ds, "I04")
         Catch ex As Exception
             Me.Enabled = True
@@ -470,6 +478,8 @@ Public Class KMU700
             PictureBox1.Invalidate()
         Catch ex As SqlCeException
             ShowCEErrors(ex)
+            ProgressBar1.Visible = False
+            Me.Enabled = True
         Finally
             cn_U51.Close()
             ds.Clear()
@@ -554,6 +564,8 @@ Public Class KMU700
             PictureBox1.Invalidate()
         Catch ex As SqlCeException
             ShowCEErrors(ex)
+            ProgressBar1.Visible = False
+            Me.Enabled = True
         Finally
             cn_U51.Close()
             ds.Clear()

@@ -245,8 +245,9 @@ Public Class KMU701
 
                 DataModule.ralmevoPDA_log("***儲位上傳作業結束(依品號)***", 2)
             Catch ex As Exception
-                ' Undoes all deletes and inserts sent in this upload.
-                mySqlTrans.Rollback()
+                ' Undoes all deletes and inserts sent in this upload; after Commit the transaction
+                ' no longer has a connection and there is nothing to undo.
+                If Not mySqlTrans.Connection Is Nothing Then mySqlTrans.Rollback()
                 Me.Enabled = True
                 ProgressBar1.Visible = False
                 ProgressBar1.Maximum = 100
@@ -254,7 +255,7 @@ Public Class KMU701
                 MsgBox("儲位資料上傳失敗!!")
                 DataModule.ralmevoPDA_log("儲位資料上傳失敗", 0)
                 DataModule.ralmevoPDA_log("***儲位上傳作業結束(依品號)***", 2)
-                MyConnection.Close()
+                cnnsql.Close()
                 Exit Sub
             End Try
         Else
@@ -289,13 +290,14 @@ Public Class KMU701
     End Sub
 
     Private Sub btnOpWin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpWin.Click
-        ' Cleared so that the first product newly added from the list becomes the selected one.
-        U54_01.Text = ""
         Dim openwin As New openwin
         openwin.Key.Text = "U52"
         openwin.ShowDialog()
+        ' A cancelled list leaves the product shown as it was.
         If openwin.YN.Text.Trim = "Y" Then
-
+            Dim oldU54_01 As String = U54_01.Text
+            ' Cleared so that the first product newly added from the list becomes the selected one.
+            U54_01.Text = ""
 
             Me.Refresh()
             Me.Enabled = False
@@ -317,8 +319,9 @@ Public Class KMU701
                     End If
                 End If
             Next
+            ' If nothing new was added, the product shown before stays selected.
+            If U54_01.Text = "" Then U54_01.Text = oldU54_01
             RefreshGrid()
-            ' If nothing new was added, U54_01 is still empty and SetGridCurrentCell does nothing.
             SetGridCurrentCell(U54_01.Text.Trim, 1)
             ShowU54(U54_01.Text.Trim)
             U52_04.Text = ""

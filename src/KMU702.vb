@@ -249,9 +249,8 @@ Partial Public Class KMU702
 
                 Call ralmevoPDA_log("上傳完成，系統刪除儲位資料", 0)
 
-                ' This delete has no WHERE clause, so after a successful upload every location
-                ' held in U54A is cleared, not only the current one.
-                Call DataChang("delete U54A ", "", "", "")
+                ' Only the uploaded location's rows are cleared; rows held for other locations stay.
+                Call DataChang("delete U54A where U54_00=@key1 and U54_02=@key2 ", Form1.Inc.Text.Trim, U54_02A.Text.Trim, "")
                 ' Clearing the current location makes RefreshGrid show an empty grid.
                 U54_02A.Text = ""
 
@@ -261,7 +260,8 @@ Partial Public Class KMU702
                 Call ralmevoPDA_log("***儲位上傳作業結束(依儲位)***", 2)
 
             Catch ex As Exception
-                tx.Rollback()
+                ' After Commit the transaction has no connection and there is nothing to undo.
+                If Not tx.Connection Is Nothing Then tx.Rollback()
                 Me.Enabled = True
                 ProgressBar1.Visible = False
 
@@ -469,6 +469,8 @@ Partial Public Class KMU702
             Call ralmevoPDA_log("儲位：" & U54_02 & " 資料下載完成", 0)
         Catch exsql As SqlCeException
             ShowCEErrors(exsql)
+            ProgressBar1.Visible = False
+            Me.Enabled = True
         Finally
 
             cn.Close()
@@ -489,12 +491,12 @@ Partial Public Class KMU702
             ' mark: '' gives "N" and "V" gives "Y".
             CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(0) = IIf(CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(0) = "", "V", "")
 
-            ' Rows are matched on U54_00, U54_00A and item only. The same item held under another
-            ' location in U54A flips with it.
-            sql1 = "update U54A set U54_chk=@key1 where U54_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and U54_00A='" & Form1.U50_00A.Text.Trim.Replace("'", "''") & "' and U54_01=@key2 "
+            ' Rows are matched on U54_00, U54_00A, item and the location shown, so the same item
+            ' held under another location in U54A keeps its own flag.
+            sql1 = "update U54A set U54_chk=@key1 where U54_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and U54_00A='" & Form1.U50_00A.Text.Trim.Replace("'", "''") & "' and U54_01=@key2 and U54_02=@key3 "
             ' Item(3) is U54_01 in the order of RefreshGrid's select list (U54_chk, U52_02,
             ' U52_04, U54_01, U54_new).
-            Call DataChang(sql1, CStr(IIf(CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(0) = "", "N", "Y")), CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(3).ToString.Trim, "")
+            Call DataChang(sql1, CStr(IIf(CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(0) = "", "N", "Y")), CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(3).ToString.Trim, U54_02A.Text.Trim)
 
             Grid1.Select(Grid1.CurrentRowIndex)
             Grid1.Enabled = True

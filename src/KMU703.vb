@@ -266,14 +266,15 @@ Public Class KMU703
                 Me.Enabled = True
                 MsgBox("缺貨資料上傳完成!!")
                 ralmevoPDA_log("上傳完成，系統刪除缺貨資料", 0)
-                ' The local list is deleted only after the commit succeeds. This statement clears
-                ' the whole table, not only the current U52B_00 rows.
-                DataChang("delete U52B ", "", "", "")
+                ' The local list is deleted only after the commit succeeds, and only the current
+                ' U52B_00 rows, the ones uploaded.
+                DataChang("delete U52B where U52B_00=@key1 ", Form1.Inc.Text.Trim, "", "")
                 RefreshGrid()
                 U52_04.Focus()
                 ralmevoPDA_log("***缺貨上傳作業結束***", 2)
             Catch ex As Exception
-                Trans.Rollback()
+                ' After Commit the transaction has no connection and there is nothing to undo.
+                If Not Trans.Connection Is Nothing Then Trans.Rollback()
                 Me.Enabled = True
                 ProgressBar1.Visible = False
                 ProgressBar1.Maximum = 100
@@ -304,7 +305,7 @@ Public Class KMU703
         request.ShowDialog()
         If request.YN.Text.Trim = "Y" Then
             Me.Refresh()
-            DataChang("delete U52B ", "", "", "")
+            DataChang("delete U52B where U52B_00=@key1 ", Form1.Inc.Text.Trim, "", "")
             RefreshGrid()
             U52_04.Focus()
         End If

@@ -327,10 +327,9 @@ Public Class KMU704
 
                 ralmevoPDA_log("上傳完成，系統刪除點收資料", 0)
 
-                ' These deletes have no condition, so every U56 and U57 row goes, not only this
-                ' Inc's.
-                DataChang("delete U56 ", "", "", "")
-                DataChang("delete U57 ", "", "", "")
+                ' Only this Inc's header and lines go, the ones uploaded.
+                DataChang("delete U56 where U56_00=@key1 ", Form1.Inc.Text.Trim, "", "")
+                DataChang("delete U57 where U57_00=@key1 ", Form1.Inc.Text.Trim, "", "")
                 InputClear()
 
                 RefreshGrid() '產生U57已掃讀資料 Grid
@@ -349,7 +348,8 @@ Public Class KMU704
 
                 ralmevoPDA_log("***點收上傳作業結束***", 2)
             Catch ex As Exception
-                tran.Rollback() '發生錯誤時Rollback
+                ' After Commit the transaction has no connection and there is nothing to undo.
+                If Not tran.Connection Is Nothing Then tran.Rollback() '發生錯誤時Rollback
                 Me.Enabled = True
                 ProgressBar1.Visible = False
                 ProgressBar1.Maximum = 100
@@ -411,8 +411,8 @@ Public Class KMU704
 
 #Region "更換廠商"
     Private Sub btnChg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChg.Click
-        ' The prompt appears only when a header exists. Confirming clears all local header and
-        ' line rows.
+        ' The prompt appears only when a header exists. Confirming clears this Inc's local header
+        ' and line rows.
         If CInt(String_ReturnCe("select count(*) from U56 where U56_00='" & Form1.Inc.Text.Trim & "' ")) > 0 Then
             Dim myform As New request
             myform.Msg2.Text = "尚有廠商點貨資料" '第一列顯示
@@ -424,8 +424,8 @@ Public Class KMU704
             If myform.YN.Text.Trim = "Y" Then
                 Me.Refresh()
 
-                DataChang("delete U56 where 1=1", "", "", "")
-                DataChang("delete U57 where 1=1", "", "", "")
+                DataChang("delete U56 where U56_00=@key1", Form1.Inc.Text.Trim, "", "")
+                DataChang("delete U57 where U57_00=@key1", Form1.Inc.Text.Trim, "", "")
                 InputClear()
 
                 RefreshGrid() '產生U57已掃讀資料 Grid

@@ -220,7 +220,8 @@ Public Class KMU705
                 ralmevoPDA_log("***儲位移轉作業結束***", 2)
 
             Catch ex As Exception
-                Transaction.Rollback()
+                ' After Commit the transaction has no connection and there is nothing to undo.
+                If Not Transaction.Connection Is Nothing Then Transaction.Rollback()
                 Enabled = True
                 ProgressBar1.Visible = False
                 ProgressBar1.Maximum = 100
@@ -372,6 +373,8 @@ Public Class KMU705
             fenleLor.DataModule.ralmevoPDA_log("儲位：" & U54_02 & " 資料下載完成", 0)
         Catch ex As SqlCeException
             fenleLor.DataModule.ShowCEErrors(ex)
+            ProgressBar1.Visible = False
+            Enabled = True
         Finally
             conn0.Close()
             dsWork.Clear()
@@ -386,8 +389,8 @@ Public Class KMU705
             Grid1.DataSource.Rows(Grid1.CurrentRowIndex).Item(0) = IIf(Grid1.DataSource.Rows(Grid1.CurrentRowIndex).Item(0) = "", "V", "")
             Dim Updstr As String = "update U54A set U54_chk=@key1 where U54_00='" & Form1.Inc.Text.Trim &
             "' and U54_00A='" & Form1.U50_00A.Text.Trim &
-            "' and U54_01=@key2 "
-            DataChang(Updstr, CStr(IIf(Grid1.DataSource.Rows(Grid1.CurrentRowIndex).Item(0) = "", "N", "Y")), Grid1.DataSource.Rows(Grid1.CurrentRowIndex).Item(3).ToString.Trim, "")
+            "' and U54_01=@key2 and U54_02=@key3 "
+            DataChang(Updstr, CStr(IIf(Grid1.DataSource.Rows(Grid1.CurrentRowIndex).Item(0) = "", "N", "Y")), Grid1.DataSource.Rows(Grid1.CurrentRowIndex).Item(3).ToString.Trim, U54_02A.Text.Trim)
             Grid1.Select(Grid1.CurrentRowIndex)
             Grid1.Enabled = True
             U54_02B.Focus()

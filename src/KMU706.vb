@@ -152,13 +152,14 @@ Public Class KMU706
     Private Sub btnOpWin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpWin.Click
         '開窗
         Dim I As Integer
-        ' Cleared so that U54_01 ends up holding the first item newly loaded by this selection. It
-        ' stays empty if every selected item was already cached.
-        U54_01.Text = ""
         Dim openwin As New fenleLor.openwin
         openwin.Key.Text = "U52"
         openwin.ShowDialog()
+        ' A cancelled selection leaves the refresh key as it was.
         If openwin.YN.Text.Trim = "Y" Then
+            Dim oldU54_01 As String = U54_01.Text
+            ' Cleared so that U54_01 ends up holding the first item newly loaded by this selection.
+            U54_01.Text = ""
             Me.Refresh()
             Me.Enabled = False
             For I = 0 To CType(openwin.Grid1.DataSource, DataTable).Rows.Count - 1
@@ -174,6 +175,8 @@ Public Class KMU706
                     End If
                 End If
             Next
+            ' If every selected item was already cached, the refresh key stays as it was.
+            If U54_01.Text = "" Then U54_01.Text = oldU54_01
             RefreshGrid()
             U52_04.Text = ""
             U52_04.Focus()
@@ -295,6 +298,7 @@ Public Class KMU706
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            sqlmypcon.Close()
             Exit Sub
         End Try
 
@@ -343,6 +347,8 @@ Public Class KMU706
             ralmevoPDA_log("成品：" & U52_01 & " 儲位資料下載完成", 0)
         Catch ex As SqlCeException
             ShowCEErrors(ex)
+            ProgressBar1.Visible = False
+            Me.Enabled = True
         Finally
             conn.Close()
             dt1.Clear()

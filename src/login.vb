@@ -192,9 +192,9 @@ Public Class login
         myconnect1.Close()
 
         myconnect2 = New SqlServerCe.SqlCeConnection(ConnectStringCe)
-        myconnect2.Open()
 
         Try
+            myconnect2.Open()
             Dim mycommand As New SqlServerCe.SqlCeCommand("", myconnect2)
 
             ' A True result leads to creating the table, so here True means the table is absent.

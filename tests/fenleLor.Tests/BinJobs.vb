@@ -26,6 +26,11 @@ Public Class BinJobs
             app.Scan(form.U52_04, "4710001")
             app.Sync(form)
             Assert.Equal("A-02 Y,A-01 Y", Bins(app, form))
+            ' The pick list opened and cancelled leaves P001 the product being edited.
+            app.Click(form.btnOpWin)
+            Dim list As fenleLor.openwin = app.WaitFor(Of fenleLor.openwin)()
+            app.Click(list.btnN, list)
+            app.WaitClosed(list)
 
             app.Scan(form.U54_02, "")
             Assert.Equal("新儲位不可空白!!", app.Message())
@@ -80,6 +85,8 @@ Public Class BinJobs
             Dim form As fenleLor.KMU702 = app.Open(Of fenleLor.KMU702)(Function(m) m.KMU702)
             app.Scan(form.U52_04, "4710003")
             Assert.Equal("儲位不可空白!!", app.Message())
+            ' P001 is held at A-02 as well, which stays as it was while A-01 is edited and sent.
+            app.Scan(form.U54_02, "A-02")
             app.Scan(form.U54_02, "a-01")
             app.Sync(form)
             Assert.Equal("A-01", app.Read(form, Function() form.U54_02A.Text))
@@ -96,7 +103,7 @@ Public Class BinJobs
             Assert.Equal("確定要上傳儲位資料?", app.Confirm(True))
             Assert.Equal("儲位資料上傳完成!!", app.Message())
             Assert.Equal("P002,P003", central.Rows("select U15_01 from U15 where U15_00A='1' and U15_02='A-01' order by U15_01"))
-            Assert.Equal("0", Handheld.LocalRows("select count(*) from U54A"))
+            Assert.Equal("P001 A-02 Y", Handheld.LocalRows("select U54_01,U54_02,U54_chk from U54A"))
             Assert.Equal("", app.Rows(form.Grid1, "U54_01"))
         End Using
     End Sub
@@ -122,6 +129,7 @@ Public Class BinJobs
     Public Sub BinTransferMovesTheTickedItems()
         Using central As New Central, app As Handheld = Start(central)
             Dim form As fenleLor.KMU705 = app.Open(Of fenleLor.KMU705)(Function(m) m.KMU705)
+            app.Scan(form.U54_02, "a-02")
             app.Scan(form.U54_02, "a-01")
             app.Sync(form)
             Assert.Equal(" P001, P002", app.Rows(form.Grid1, "U54_chk", "U54_01"))
@@ -130,13 +138,15 @@ Public Class BinJobs
             app.Scan(form.U54_02B, "a-01")
             Assert.Equal("不可移轉至原本儲位!!", app.Message())
 
-            app.Tap(form.Grid1, 1, 1)
+            app.Tap(form.Grid1, 0, 1)
+            app.Sync(form)
+            Assert.Equal("N", Handheld.LocalRows("select U54_chk from U54A where U54_02='A-02'"))
             app.Scan(form.U54_02B, "c-07")
             app.Click(form.btnUL, form)
             Assert.Equal("提醒：移轉至C-07，該儲位目前不存在!! 確定要移轉儲位資料?", app.Confirm(True))
             Assert.Equal("儲位資料移轉完成!!", app.Message())
-            Assert.Equal("P001 A-01 U009,P001 A-02 U009,P002 C-07 U001", central.Rows("select U15_01,U15_02,U15_96 from U15 where U15_00A='1' order by U15_01,U15_02"))
-            Assert.Equal(" P001", app.Rows(form.Grid1, "U54_chk", "U54_01"))
+            Assert.Equal("P001 A-02 U009,P001 C-07 U001,P002 A-01 U009", central.Rows("select U15_01,U15_02,U15_96 from U15 where U15_00A='1' order by U15_01,U15_02"))
+            Assert.Equal(" P002", app.Rows(form.Grid1, "U54_chk", "U54_01"))
         End Using
     End Sub
 

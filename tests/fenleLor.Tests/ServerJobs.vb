@@ -77,6 +77,9 @@ Public Class ServerJobs
                 Assert.Equal("存檔完成!!", app.Message())
                 Assert.Equal("B 1 高雄店", Handheld.LocalRows("select * from U55"))
                 Assert.Equal("1 高雄店 False", app.Read(settings, Function() String.Join(",", CType(settings.U50_00A.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1))) & " " & settings.U50_00.Enabled))
+                ' Saved again before a branch is picked: the branch box is blank.
+                app.Click(settings.btnSave, settings)
+                Assert.Equal("存檔完成!!", app.Message())
 
                 app.Post(settings, Sub() settings.U50_00A.SelectedValue = "1")
                 app.Click(settings.btnSave, settings)
@@ -87,10 +90,44 @@ Public Class ServerJobs
     End Sub
 
     <Fact>
+    Public Sub UpdatesFailingOnTheHandheldGiveTheSettingsScreenBack()
+        Using central As New Central
+            Companies(central)
+            ' Company B lists its branch twice, and P001 has two main units in company B.
+            central.Exec("insert V08 values ('B','1','高雄店')")
+            central.Exec("insert I04 values ('P001','綠茶','600ml','4710001','DR','Y','P','C101')")
+            central.Exec("insert I09 values ('B','P001','Y','瓶','1',1),('B','P001','Y','罐','1',1)")
+            Handheld.ClearDevice()
+            Using app As New Handheld
+                Dim settings As fenleLor.KMU700 = app.WaitFor(Of fenleLor.KMU700)()
+                app.Post(settings, Sub() settings.U50_01.Text = central.Address)
+                app.Click(settings.btnSave, settings)
+                app.Message()
+                app.Click(settings.btnUpU51, settings)
+                app.Message()
+                app.Post(settings, Sub() settings.U50_00.SelectedValue = "B")
+                app.Click(settings.btnSave, settings)
+                Assert.Contains("UNIQUE constraint failed: U55", app.Message())
+                Assert.True(app.Read(settings, Function() settings.Enabled))
+
+                ' U001 now has an account in two companies.
+                central.Exec("insert V02 values ('2','U001','王小明','qrst','E001')")
+                app.Click(settings.btnUpU51, settings)
+                Assert.Contains("UNIQUE constraint failed: U51", app.Message())
+                Assert.True(app.Read(settings, Function() settings.Enabled))
+                app.Click(settings.btnUpU52, settings)
+                Assert.Contains("UNIQUE constraint failed: U52", app.Message())
+                Assert.True(app.Read(settings, Function() settings.Enabled))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UpdateProductsTakesFinishedGoodsWithTheirMainUnit()
         Using central As New Central
             central.Exec("insert I04 values ('P001','綠茶','600ml','4710001','DR','Y','P','C101'),('P002','紅茶','600ml','4710002','DR','N','P','C102'),('M001','紙箱','','4710009','PK','N','M','')")
-            central.Exec("insert I09 values ('A','P001','Y','瓶','1',1),('A','P001','N','箱','2',24)")
+            ' Units of company B are not company A's.
+            central.Exec("insert I09 values ('A','P001','Y','瓶','1',1),('A','P001','N','箱','2',24),('B','P001','Y','罐','1',1),('B','P002','Y','箱','2',12)")
             Handheld.PrepareDevice(Handheld.Clerk)
             central.Serve()
             Using app As New Handheld

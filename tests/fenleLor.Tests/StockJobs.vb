@@ -16,6 +16,8 @@ Public Class StockJobs
     Public Sub ShelfShortageListsItemsAndUploadsThemUnderTheDaysNextBatch()
         Using central As New Central, app As Handheld = Start(central)
             central.Exec("insert U17 (U17_00,U17_01,U17_02,U17_04) values ('A','" & Day & "004','" & Date.Today.ToString("yyyy/MM/dd") & "',1),('A','" & Day & "009','2001/01/01',1)")
+            ' The list of another company on the same handheld stays through clearing and uploading.
+            Handheld.Local("insert U52B values ('B','P009',1)")
             Dim form As fenleLor.KMU703 = app.Open(Of fenleLor.KMU703)(Function(m) m.KMU703)
             app.Scan(form.U52_04, "4710003")
             app.Click(form.btnCancel, form)
@@ -42,7 +44,7 @@ Public Class StockJobs
             Assert.Equal("缺貨資料上傳完成!!", app.Message())
             Assert.Equal(Day & "005 1 1 P001 1 U0012 0 U001," & Day & "005 1 2 P003 1 U0012 0 U001",
                          central.Rows("select U17_01,U17_00A,U17_04,U17_05,U17_07,U17_08,U17_09,U17_96 from U17 where U17_01 like '%005' order by U17_04"))
-            Assert.Equal("0", Handheld.LocalRows("select count(*) from U52B"))
+            Assert.Equal("B P009", Handheld.LocalRows("select U52B_00,U52B_01 from U52B"))
             Assert.Equal("", app.Rows(form.Grid1, "U52_01"))
         End Using
     End Sub
@@ -70,9 +72,16 @@ Public Class StockJobs
         End Using
     End Sub
 
+    ''' <summary>A receipt of company B left counted on the same handheld, which company A's work leaves alone.</summary>
+    Private Shared Sub OtherCompanysReceipt()
+        Handheld.Local("insert U56 values ('B','tempKey',getdate(),'V002','U0099')")
+        Handheld.Local("insert U57 values ('B','tempKey',getdate(),1,'P003',7)")
+    End Sub
+
     <Fact>
     Public Sub VendorReceivingCountsItemsAndUploadsLinesAndHeader()
         Using central As New Central, app As Handheld = Start(central)
+            OtherCompanysReceipt()
             Dim form As fenleLor.KMU704 = app.Open(Of fenleLor.KMU704)(Function(m) m.KMU704)
             Assert.Equal("王小明", app.Read(form, Function() form.U56_08.Text))
             app.Scan(form.U56_04, "V999")
@@ -102,7 +111,7 @@ Public Class StockJobs
             Assert.Equal("點收資料上傳完成!!", app.Message())
             Assert.Equal(Day & "001 1 P002 2 4 96 U001", central.Rows("select U19_01,U19_04,U19_05,U19_07,U19_52,U19_55,U19_96 from U19"))
             Assert.Equal(Day & "001 1 V001 N U0012 U001", central.Rows("select U18_01,U18_00A,U18_04,U18_09,U18_08,U18_96 from U18"))
-            Assert.Equal("0 0", Handheld.LocalRows("select count(*),(select count(*) from U57) from U56"))
+            Assert.Equal("B B", Handheld.LocalRows("select U56_00,(select U57_00 from U57) from U56"))
             Assert.Equal(" False", app.Read(form, Function() form.U56_04.Text & " " & form.U56_04.ReadOnly))
         End Using
     End Sub
@@ -110,6 +119,7 @@ Public Class StockJobs
     <Fact>
     Public Sub VendorReceivingPickListChangeOfVendorAndFailingUpload()
         Using central As New Central, app As Handheld = Start(central)
+            OtherCompanysReceipt()
             Dim form As fenleLor.KMU704 = app.Open(Of fenleLor.KMU704)(Function(m) m.KMU704)
             app.Click(form.btnOpWin)
             app.Pick(1)
@@ -120,7 +130,7 @@ Public Class StockJobs
             app.Click(form.btnChg, form)
             Assert.Equal("尚有廠商點貨資料 更換廠商將清除點貨資料，是否繼續?", app.Confirm(True))
             app.Sync(form)
-            Assert.Equal("0 0 False", Handheld.LocalRows("select count(*),(select count(*) from U57) from U56") & " " & app.Read(form, Function() form.U56_04.ReadOnly))
+            Assert.Equal("B B False", Handheld.LocalRows("select U56_00,(select U57_00 from U57) from U56") & " " & app.Read(form, Function() form.U56_04.ReadOnly))
 
             app.Scan(form.U56_04, "V001")
             app.Scan(form.U52_04, "4710001")
@@ -131,7 +141,7 @@ Public Class StockJobs
             app.Confirm(True)
             Assert.Equal("點收資料上傳失敗!!", app.Message())
             Assert.Equal("0", central.Rows("select count(*) from U19"))
-            Assert.Equal("V001 P001 6", Handheld.LocalRows("select U56_04,U57_05,U57_52 from U57 join U56 on U56_01=U57_01"))
+            Assert.Equal("V001 P001 6", Handheld.LocalRows("select U56_04,U57_05,U57_52 from U57 join U56 on U56_00=U57_00 and U56_01=U57_01 where U57_00='A'"))
         End Using
     End Sub
 
@@ -151,6 +161,11 @@ Public Class StockJobs
             ' Newest first; the two rows of P001 came at the same moment.
             Assert.StartsWith("P002 B-01,", app.Rows(form.Grid1, "U52_01", "U54_02"))
             Assert.Equal("P001 A-01,P001 A-02,P002 B-01", String.Join(",", app.Rows(form.Grid1, "U52_01", "U54_02").Split(","c).OrderBy(Function(r) r)))
+            ' The pick list opened and cancelled leaves the refresh working.
+            app.Click(form.btnOpWin)
+            Dim list As fenleLor.openwin = app.WaitFor(Of fenleLor.openwin)()
+            app.Click(list.btnN, list)
+            app.WaitClosed(list)
 
             central.Exec("update I08 set I08_02='B-02' where I08_01='P002'")
             app.Click(form.btnRe)
