@@ -344,19 +344,21 @@ Module DataModule
                     Dim rec As Rectangle = lbl.Bounds
                     rec.X = rec.X - targetPB.Location.X
                     rec.Y = rec.Y - targetPB.Location.Y
+                    Dim brush As New SolidBrush(lbl.ForeColor)
                     If lbl.TextAlign = ContentAlignment.TopLeft Then
-                        grx.DrawString(lbl.Text, lbl.Font, New SolidBrush(lbl.ForeColor), CType(rec, RectangleF))
+                        grx.DrawString(lbl.Text, lbl.Font, brush, CType(rec, RectangleF))
                     ElseIf lbl.TextAlign = ContentAlignment.TopCenter Then
                         Dim strMeasure As SizeF = grx.MeasureString(lbl.Text, lbl.Font)
                         Dim X As Integer = rec.X + lbl.Width / 2 - CInt(strMeasure.Width) / 2
                         Dim newRec As New Rectangle(X, rec.Top, CInt(strMeasure.Width), CInt(strMeasure.Height))
-                        grx.DrawString(lbl.Text, lbl.Font, New SolidBrush(lbl.ForeColor), CType(newRec, RectangleF))
+                        grx.DrawString(lbl.Text, lbl.Font, brush, CType(newRec, RectangleF))
                     ElseIf lbl.TextAlign = ContentAlignment.TopRight Then
                         Dim strMeasure As SizeF = grx.MeasureString(lbl.Text, lbl.Font)
                         Dim X As Integer = rec.Right - CInt(strMeasure.Width)
                         Dim newRec As New Rectangle(X, rec.Top, CInt(strMeasure.Width), CInt(strMeasure.Height))
-                        grx.DrawString(lbl.Text, lbl.Font, New SolidBrush(lbl.ForeColor), CType(newRec, RectangleF))
+                        grx.DrawString(lbl.Text, lbl.Font, brush, CType(newRec, RectangleF))
                     End If
+                    brush.Dispose()
                 End If
             End If
         Next

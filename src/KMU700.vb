@@ -123,6 +123,7 @@ Public Class KMU700
                 ProgressBar1.Visible = False
                 ProgressBar1.Value = 1
                 MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
+                cn_U50.Close()
                 Exit Sub
             End Try
             cn_U50.Close()
@@ -253,6 +254,7 @@ Public Class KMU700
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            cn_U50.Close()
             Exit Sub
         End Try
 
@@ -413,6 +415,7 @@ Public Class KMU700
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            cn_U50.Close()
             Exit Sub
         End Try
         cn_U50.Close()
@@ -518,6 +521,7 @@ Public Class KMU700
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            cn_U50.Close()
             Exit Sub
         End Try
         cn_U50.Close()

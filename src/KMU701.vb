@@ -133,6 +133,7 @@ Public Class KMU701
         request.Msg.Text = "確定要上傳儲位資料?"
         request.ShowDialog()
         If request.YN.Text.Trim = "Y" Then
+            request.Dispose()
 
             Me.Refresh()
             Me.Enabled = False
@@ -259,6 +260,7 @@ Public Class KMU701
                 Exit Sub
             End Try
         Else
+            request.Dispose()
             DataModule.ralmevoPDA_log("儲位資料上傳取消", 0)
             DataModule.ralmevoPDA_log("***儲位上傳作業結束(依品號)***", 2)
         End If
@@ -586,6 +588,7 @@ Public Class KMU701
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             DataModule.ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            cnnsql.Close()
             Exit Sub
         End Try
         cnnsql.Close()
@@ -625,6 +628,8 @@ Public Class KMU701
             DataModule.ralmevoPDA_log("成品：" + U52_01 + " 儲位資料下載完成", 0)
         Catch ex As SqlCeException
             DataModule.ShowCEErrors(ex)
+            ProgressBar1.Visible = False
+            Me.Enabled = True
         Finally
             MyConnection.Close()
             toUser.Clear()

@@ -129,6 +129,7 @@ Partial Public Class KMU702
         request.ShowDialog()
 
         If request.YN.Text.Trim = "Y" Then
+            request.Dispose()
             ' The form is repainted before it is disabled, so the closed dialog's area is redrawn
             ' before the blocking work starts.
             Me.Refresh()
@@ -270,10 +271,11 @@ Partial Public Class KMU702
                 MsgBox("儲位資料上傳失敗!!", 0)
                 Call ralmevoPDA_log("儲位資料上傳失敗", 0)
                 Call ralmevoPDA_log("***儲位上傳作業結束(依儲位)***", 2)
-                cn.Close()
+                conS.Close()
                 Exit Sub
             End Try
         Else
+            request.Dispose()
             Call ralmevoPDA_log("儲位資料上傳取消", 0)
             Call ralmevoPDA_log("***儲位上傳作業結束(依儲位)***", 2)
         End If
@@ -420,6 +422,7 @@ Partial Public Class KMU702
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!", 0)
             Call ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            cnS.Close()
             Exit Sub
         End Try
 

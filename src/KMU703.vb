@@ -134,6 +134,7 @@ Public Class KMU703
         request.Msg.Text = "確定要上傳缺貨資料?"
         request.ShowDialog()
         If request.YN.Text.Trim = "Y" Then
+            request.Dispose()
             Me.Refresh()
             Me.Enabled = False
 
@@ -282,12 +283,13 @@ Public Class KMU703
                 MsgBox("缺貨資料上傳失敗!!")
                 ralmevoPDA_log("缺貨資料上傳失敗", 0)
                 ralmevoPDA_log("***缺貨上傳作業結束***", 2)
-                sqlconnect.Close()
+                connect.Close()
                 MsgBox(ex.Message.ToString.Trim)
                 Exit Sub
             End Try
 
         Else
+            request.Dispose()
             ralmevoPDA_log("缺貨資料上傳取消", 0)
             ralmevoPDA_log("***缺貨上傳作業結束***", 2)
         End If

@@ -192,6 +192,7 @@ Public Class KMU704
         myform.ShowDialog()
 
         If myform.YN.Text.Trim = "Y" Then
+            myform.Dispose()
             Me.Refresh()
             ' The form is disabled so no scan or tap can change U57 while it is being read and
             ' sent.
@@ -366,6 +367,7 @@ Public Class KMU704
             End Try
 
         Else
+            myform.Dispose()
             ralmevoPDA_log("點收資料上傳取消", 0)
             ralmevoPDA_log("***點收上傳作業結束***", 2)
         End If

@@ -113,6 +113,7 @@ Public Class KMU705
         request.Msg.Text = "確定要移轉儲位資料?"
         request.ShowDialog()
         If request.YN.Text.Trim = "Y" Then
+            request.Dispose()
             Refresh()
             Enabled = False
             ProgressBar1.Visible = True
@@ -230,11 +231,12 @@ Public Class KMU705
                 '顯示處理記錄
                 ralmevoPDA_log("儲位資料移轉失敗", 0)
                 ralmevoPDA_log("***儲位移轉作業結束***", 2)
-                Conn0.Close()
+                conn.Close()
                 Exit Sub
             End Try
 
         Else
+            request.Dispose()
             '顯示處理記錄
             ralmevoPDA_log("儲位資料移轉取消", 0)
             ralmevoPDA_log("***儲位移轉作業結束***", 2)
@@ -341,6 +343,7 @@ Public Class KMU705
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             fenleLor.DataModule.ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            conn.Close()
             Exit Sub
         End Try
         '關閉連線

@@ -81,8 +81,8 @@ Public Class login
             Dim mydialog As New KMU700
             mydialog.ShowDialog()
         End If
-        ' isnull turns a missing update date into "", which shows the first-use message.
-        If String_ReturnCe("select isnull(U50_03,'') from U50 where 1=1 ") = "" Then
+        ' A missing update date reads as "", which shows the first-use message.
+        If String_ReturnCe("select U50_03 from U50 where 1=1 ") = "" Then
             msg1.Text = "* 初次使用系統請先更新帳號資料"
         Else
             TextBox1.Focus()
@@ -186,6 +186,7 @@ Public Class login
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
+            myconnect1.Close()
             Exit Sub
         End Try
 
