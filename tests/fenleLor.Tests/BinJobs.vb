@@ -28,9 +28,7 @@ Public Class BinJobs
             Assert.Equal("A-02 Y,A-01 Y", Bins(app, form))
             ' The pick list opened and cancelled leaves P001 the product being edited.
             app.Click(form.btnOpWin)
-            Dim list As fenleLor.openwin = app.WaitFor(Of fenleLor.openwin)()
-            app.Click(list.btnN, list)
-            app.WaitClosed(list)
+            app.CancelPick()
 
             app.Scan(form.U54_02, "")
             Assert.Equal("新儲位不可空白!!", app.Message())

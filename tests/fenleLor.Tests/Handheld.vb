@@ -264,6 +264,13 @@ Public NotInheritable Class Handheld
         WaitClosed(list)
     End Sub
 
+    ''' <summary>Closes the pick list now open with its cancel item.</summary>
+    Public Sub CancelPick()
+        Dim list As fenleLor.openwin = WaitFor(Of fenleLor.openwin)()
+        Click(list.btnN, list)
+        WaitClosed(list)
+    End Sub
+
     ''' <summary>Closes the program's windows, the last opened first, until its thread ends.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim limit As Date = Now.AddSeconds(Wait)

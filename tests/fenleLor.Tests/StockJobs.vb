@@ -163,9 +163,7 @@ Public Class StockJobs
             Assert.Equal("P001 A-01,P001 A-02,P002 B-01", String.Join(",", app.Rows(form.Grid1, "U52_01", "U54_02").Split(","c).OrderBy(Function(r) r)))
             ' The pick list opened and cancelled leaves the refresh working.
             app.Click(form.btnOpWin)
-            Dim list As fenleLor.openwin = app.WaitFor(Of fenleLor.openwin)()
-            app.Click(list.btnN, list)
-            app.WaitClosed(list)
+            app.CancelPick()
 
             central.Exec("update I08 set I08_02='B-02' where I08_01='P002'")
             app.Click(form.btnRe)
