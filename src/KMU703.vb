@@ -92,9 +92,9 @@ Public Class KMU703
     End Sub
 
     Private Sub RefreshGrid()
-        Dim sqlconnect As New SqlCe.SqlCeConnection(ConnectStringCe)
+        Dim sqlconnect As New SqlServerCe.SqlCeConnection(ConnectStringCe)
         Dim DsA As DataSet
-        Dim dataadapter As SqlCe.SqlCeDataAdapter
+        Dim dataadapter As SqlServerCe.SqlCeDataAdapter
         Dim sqlstring As String = ""
 
         DsA = New DataSet
@@ -110,7 +110,7 @@ Public Class KMU703
         sqlstring = "select '刪' del,U52_01,U52_02,U52_04,(case U52_08 when 'Y' then 'Y' else '' end) U52_08 from U52B left join U52 on U52_01=U52B_01 where U52B_00=@U52B_00 order by U52B_02 "
 
 
-        dataadapter = New SqlCe.SqlCeDataAdapter(sqlstring, sqlconnect)
+        dataadapter = New SqlServerCe.SqlCeDataAdapter(sqlstring, sqlconnect)
         dataadapter.SelectCommand.Parameters.Add("@U52B_00", SqlDbType.NVarChar).Value = Form1.Inc.Text.Trim
         dataadapter.Fill(DsA, "U52B")
         Grid1.DataSource = DsA.Tables("U52B")
@@ -142,9 +142,9 @@ Public Class KMU703
             ProgressBar1.Maximum = 100
             ProgressBar1.Value = 0
 
-            Dim sqlconnect As New SqlCe.SqlCeConnection(ConnectStringCe)
+            Dim sqlconnect As New SqlServerCe.SqlCeConnection(ConnectStringCe)
             Dim DsA As New DataSet
-            Dim dataadapter As SqlCe.SqlCeDataAdapter
+            Dim dataadapter As SqlServerCe.SqlCeDataAdapter
             Dim ssql As String
             ralmevoPDA_log("讀取缺貨資料", 0)
             Try
@@ -156,7 +156,7 @@ Public Class KMU703
 
                 ssql = "select U52B_00,U52B_01,U52_05 from U52B left join U52 on U52_01=U52B_01 where U52B_00=@U52B_00 "
 
-                dataadapter = New SqlCe.SqlCeDataAdapter(ssql, sqlconnect)
+                dataadapter = New SqlServerCe.SqlCeDataAdapter(ssql, sqlconnect)
                 dataadapter.SelectCommand.Parameters.Add("@U52B_00", SqlDbType.NVarChar).Value = Form1.Inc.Text.Trim
                 dataadapter.Fill(DsA, "U52B")
                 sqlconnect.Close()
