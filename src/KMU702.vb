@@ -9,7 +9,7 @@ Partial Public Class KMU702
         '您可以在 InitializeComponent() 呼叫之後加入任何的初始設定。
     End Sub
 
-    Private Sub KMJ702_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub KMU702_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Form1.Text.Trim
 
         ' Only 800-pixel-high screens get the taller grid. Every other size keeps the designer

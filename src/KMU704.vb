@@ -18,7 +18,7 @@ Public Class KMU704
         '在 InitializeComponent() 呼叫之後加入任何初始設定 
     End Sub
 
-    Private Sub KMJ704_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub KMU704_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Form1.Text.Trim
 
         If Screen.PrimaryScreen.Bounds.Height = 800 Then

@@ -8,7 +8,7 @@ Public Class KMU705
         InitializeComponent()
     End Sub
 
-    Private Sub KMJ705_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub KMU705_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Text = Form1.Text.Trim
         If Screen.PrimaryScreen.Bounds.Height = 800 Then
             Grid1.Height = 430
