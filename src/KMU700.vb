@@ -102,18 +102,18 @@ Public Class KMU700
         '存檔
         DataChang("update U50 set U50_01=@key1,U50_02=@key2,U50_06=@key3,U50_00A='" + str_U50_00A + "',U50_00='" + U50_00 + "' where 1=1 ", U50_01.Text.Trim, U50_02.Text.Trim, IIf(Me.U50_06.Checked = True, "Y", "N"))
         '更新V08資料至U55,單頭有更新公司別,第一次設定的時候在做更新
-        If U50_00 <> "" And CType(U50_00, String) <> CType(U50_00_1, String) Then
+        If U50_00 <> "" And U50_00 <> U50_00_1 Then
             Me.Enabled = False
             ProgressBar1.Visible = True
             Me.ProgressBar1.Maximum = 100
             Me.ProgressBar1.Value = 0
             '更新回到PDA 公司代號
             Dim ds As New DataSet
-            Dim cn_U50 As New SqlConnection(ConnectString)
+            Dim cn_Server As New SqlConnection(ConnectString)
             Try
-                cn_U50.Open()
+                cn_Server.Open()
 
-                Dim da As New SqlDataAdapter("select V08_01,V08_02 from V08 where V08_00=@V08_00 ", cn_U50)
+                Dim da As New SqlDataAdapter("select V08_01,V08_02 from V08 where V08_00=@V08_00 ", cn_Server)
                 da.SelectCommand.Parameters.Add("@V08_00", SqlDbType.NVarChar).Value = U50_00
                 da.Fill(ds, "V08")
             Catch ex As Exception
@@ -123,14 +123,14 @@ Public Class KMU700
                 ProgressBar1.Visible = False
                 ProgressBar1.Value = 1
                 MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
-                cn_U50.Close()
+                cn_Server.Close()
                 Exit Sub
             End Try
-            cn_U50.Close()
-            Dim cn_U51 As New SqlCeConnection(DataModule.ConnectStringCe)
-            cn_U51.Open()
+            cn_Server.Close()
+            Dim cn_Ce As New SqlCeConnection(DataModule.ConnectStringCe)
+            cn_Ce.Open()
             Try
-                Dim cmd As New SqlCeCommand("", cn_U51)
+                Dim cmd As New SqlCeCommand("", cn_Ce)
                 '營業所代號
                 If DataModule.ChkTableExists("U55", cmd) Then
                     cmd.CommandText = "create table U55 (" & _
@@ -166,11 +166,11 @@ Public Class KMU700
                 Me.Enabled = True
                 Exit Sub
             Finally
-                cn_U51.Close()
+                cn_Ce.Close()
                 ' This also runs after a SqlCeException, so the local connection is closed and
                 ' disposed whether or not the inserts finished.
                 ds.Clear()
-                cn_U51.Dispose()
+                cn_Ce.Dispose()
                 System.GC.Collect()
             End Try
         End If
@@ -229,15 +229,15 @@ Public Class KMU700
         Me.ProgressBar1.Maximum = 100
         Me.ProgressBar1.Value = 0
         Dim ds As New DataSet
-        Dim cn_U50 As New SqlConnection(ConnectString)
+        Dim cn_Server As New SqlConnection(ConnectString)
         ' Branches are fetched for the company stored locally, not the one currently shown in the
         ' combo.
         Dim U50_00 As String = String_ReturnCe("select U50_00 from U50 where 1=1")
         Try
             '更新帳號資料
-            cn_U50.Open()
+            cn_Server.Open()
 
-            Dim da As New SqlDataAdapter("select V02_00A,V02_01,V02_02,V02_03,V02_12 from V02 ", cn_U50)
+            Dim da As New SqlDataAdapter("select V02_00A,V02_01,V02_02,V02_03,V02_12 from V02 ", cn_Server)
             da.Fill(ds, "V02")
             ' One adapter is reused; each Fill runs whatever CommandText is set at that moment and
             ' loads into its own table name.
@@ -254,17 +254,17 @@ Public Class KMU700
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
-            cn_U50.Close()
+            cn_Server.Close()
             Exit Sub
         End Try
 
-        cn_U50.Close()
+        cn_Server.Close()
 
-        Dim cn_U51 As New SqlCeConnection(DataModule.ConnectStringCe)
-        cn_U51.Open()
+        Dim cn_Ce As New SqlCeConnection(DataModule.ConnectStringCe)
+        cn_Ce.Open()
 
         Try
-            Dim cmd As New SqlCeCommand("", cn_U51)
+            Dim cmd As New SqlCeCommand("", cn_Ce)
 
             '資料庫更新
             '帳號主檔
@@ -367,9 +367,9 @@ Public Class KMU700
             ProgressBar1.Visible = False
             Me.Enabled = True
         Finally
-            cn_U51.Close()
+            cn_Ce.Close()
             ds.Clear()
-            cn_U51.Dispose()
+            cn_Ce.Dispose()
             System.GC.Collect()
         End Try
 
@@ -395,18 +395,18 @@ Public Class KMU700
         Me.ProgressBar1.Maximum = 100
         Me.ProgressBar1.Value = 0
         Dim ds As New DataSet
-        Dim cn_U50 As New SqlConnection(ConnectString)
+        Dim cn_Server As New SqlConnection(ConnectString)
         Dim U50_00 As String = String_ReturnCe("select U50_00 from U50 where 1=1")
 
         Try
-            cn_U50.Open()
+            cn_Server.Open()
 
             ' The left join keeps products that have no I09 row with I09_11='Y' for the stored
             ' company. For those, I09_12 and I09_51 come back null, and ToString turns them into "".
             ' A product with more than one such I09 row appears more than once, and the unique index
             ' on U52_01 rejects the repeat. I09_12 is aliased to I04_12 and is read under that name
             ' below.
-            Dim da As New SqlDataAdapter("select I04_01,I04_02,I04_03,I04_08,I09_12 I04_12,I04_15,I04_18,I04_22,I09_51 from I04 left join I09 on I09_01=I04_01 and I09_00=@I09_00 and I09_11='Y' where I04_21='P' ", cn_U50)
+            Dim da As New SqlDataAdapter("select I04_01,I04_02,I04_03,I04_08,I09_12 I04_12,I04_15,I04_18,I04_22,I09_51 from I04 left join I09 on I09_01=I04_01 and I09_00=@I09_00 and I09_11='Y' where I04_21='P' ", cn_Server)
             da.SelectCommand.Parameters.Add("@I09_00", SqlDbType.NVarChar).Value = U50_00
             da.Fill(ds, "I04")
         Catch ex As Exception
@@ -415,16 +415,16 @@ Public Class KMU700
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
-            cn_U50.Close()
+            cn_Server.Close()
             Exit Sub
         End Try
-        cn_U50.Close()
+        cn_Server.Close()
 
-        Dim cn_U51 As New SqlCeConnection(DataModule.ConnectStringCe)
-        cn_U51.Open()
+        Dim cn_Ce As New SqlCeConnection(DataModule.ConnectStringCe)
+        cn_Ce.Open()
 
         Try
-            Dim cmd As New SqlCeCommand("", cn_U51)
+            Dim cmd As New SqlCeCommand("", cn_Ce)
             '更新成品資料
             If DataModule.ChkTableExists("U52", cmd) Then
                 cmd.CommandText = "create table U52 (" & _
@@ -484,9 +484,9 @@ Public Class KMU700
             ProgressBar1.Visible = False
             Me.Enabled = True
         Finally
-            cn_U51.Close()
+            cn_Ce.Close()
             ds.Clear()
-            cn_U51.Dispose()
+            cn_Ce.Dispose()
             System.GC.Collect()
         End Try
 
@@ -507,13 +507,13 @@ Public Class KMU700
         Me.ProgressBar1.Maximum = 100
         Me.ProgressBar1.Value = 0
         Dim ds As New DataSet
-        Dim cn_U50 As New SqlConnection(ConnectString)
+        Dim cn_Server As New SqlConnection(ConnectString)
 
         Try
             '更新廠商資料
-            cn_U50.Open()
+            cn_Server.Open()
 
-            Dim da As New SqlDataAdapter("select V34_00A,V34_01,V34_02,V34_03 from V34 where V34_04='2' ", cn_U50)
+            Dim da As New SqlDataAdapter("select V34_00A,V34_01,V34_02,V34_03 from V34 where V34_04='2' ", cn_Server)
             da.Fill(ds, "V34")
         Catch ex As Exception
             Me.Enabled = True
@@ -521,16 +521,16 @@ Public Class KMU700
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
-            cn_U50.Close()
+            cn_Server.Close()
             Exit Sub
         End Try
-        cn_U50.Close()
+        cn_Server.Close()
 
-        Dim cn_U51 As New SqlCeConnection(DataModule.ConnectStringCe)
-        cn_U51.Open()
+        Dim cn_Ce As New SqlCeConnection(DataModule.ConnectStringCe)
+        cn_Ce.Open()
 
         Try
-            Dim cmd As New SqlCeCommand("", cn_U51)
+            Dim cmd As New SqlCeCommand("", cn_Ce)
             ' U53 gets no index, so duplicate vendor rows are accepted.
             If DataModule.ChkTableExists("U53", cmd) Then
                 cmd.CommandText = "create table U53 (" & _
@@ -571,9 +571,9 @@ Public Class KMU700
             ProgressBar1.Visible = False
             Me.Enabled = True
         Finally
-            cn_U51.Close()
+            cn_Ce.Close()
             ds.Clear()
-            cn_U51.Dispose()
+            cn_Ce.Dispose()
             System.GC.Collect()
         End Try
 
