@@ -62,7 +62,7 @@ Public Class KMU701
             .Width = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width * 0.5708333333333333
         End With
 
-        With col0
+        With col1
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = ""
@@ -71,7 +71,7 @@ Public Class KMU701
             .Width = 0
         End With
 
-        With col1
+        With col0
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = "條碼"
@@ -84,8 +84,8 @@ Public Class KMU701
         ts = New DataGridTableStyle()
 
         ' Add columns to the table style
-        ts.GridColumnStyles.Add(col1)
         ts.GridColumnStyles.Add(col0)
+        ts.GridColumnStyles.Add(col1)
         ts.GridColumnStyles.Add(col2)
         ' Must match the table name "U52A" used in Fill, or the style is ignored.
         ts.MappingName = "U52A"
@@ -390,10 +390,9 @@ Public Class KMU701
 #End Region
 #Region "儲位新增"
     Private Sub U52_04_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles U52_04.KeyDown
-        Dim Key As Integer = e.KeyCode
         Dim U52_01 As String
 
-        If Key = Keys.Enter Then
+        If e.KeyCode = Keys.Enter Then
 
             ' Step 1: the barcode must exist in the local product table U52.
             If QueryCe("select U52_04 from U52 where U52_04=@p0", U52_04.Text.Trim) = "" Then
@@ -436,9 +435,8 @@ Public Class KMU701
     End Sub
 
     Private Sub U54_02_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles U54_02.KeyDown
-        Dim Key As Integer = e.KeyCode
         Dim SelectStr As String = ""
-        If Key = Keys.Enter Then
+        If e.KeyCode = Keys.Enter Then
 
             If U54_02.Text.Trim = "" Then
                 MsgBox("新儲位不可空白!!")
@@ -457,7 +455,6 @@ Public Class KMU701
                 Exit Sub
             End If
 
-            SelectStr = ""
             ' A new bin gets the current time, so ShowU54's newest-first order puts it in the
             ' first box. It is marked new and ticked, which is what btnUL inserts.
             SelectStr = "insert U54 (U54_00,U54_00A,U54_01,U54_02,U54_03,U54_new,U54_chk) values (@p0,@p1,@p2,upper(@p3),getdate(),'1','Y') "
@@ -570,7 +567,7 @@ Public Class KMU701
         ProgressBar1.Maximum = 100
         ProgressBar1.Value = 0
         '主機端
-        Dim toUser As New DataSet
+        Dim ds As New DataSet
         Dim cnnsql As New SqlConnection(DataModule.ConnectString)
         Dim da As SqlDataAdapter
         Try
@@ -581,7 +578,7 @@ Public Class KMU701
             da.SelectCommand.Parameters.Add("@U15_01", SqlDbType.VarChar).Value = U52_01
             ' The server read finishes before anything local is touched. A connection failure
             ' exits here and leaves the existing U54 rows as they were.
-            da.Fill(toUser, "U15")
+            da.Fill(ds, "U15")
         Catch ex1 As Exception
             Me.Enabled = True
             ProgressBar1.Visible = False
@@ -606,11 +603,11 @@ Public Class KMU701
             cmdce.Parameters.Add("@U54_01", SqlDbType.VarChar).Value = U52_01
             cmdce.ExecuteNonQuery()
             ' With no server rows the maximum becomes 0 and the loop does not run.
-            ProgressBar1.Maximum = toUser.Tables("U15").Rows.Count
+            ProgressBar1.Maximum = ds.Tables("U15").Rows.Count
             ' No column list: values must follow U54's column order, which is the same order used
             ' in the selects and inserts above.
             cmdce.CommandText = "insert U54 values(@U54_00,@U54_00A,@U54_01,@U54_02,@U54_03,@U54_new,@U54_chk) "
-            For Each rdr As DataRow In toUser.Tables("U15").Rows
+            For Each rdr As DataRow In ds.Tables("U15").Rows
                 cmdce.Parameters.Clear()
                 cmdce.Parameters.Add("@U54_00", SqlDbType.VarChar).Value = Form1.Inc.Text.Trim
                 cmdce.Parameters.Add("@U54_00A", SqlDbType.VarChar).Value = rdr.Item("U15_00A").ToString.Trim
@@ -632,7 +629,7 @@ Public Class KMU701
             Me.Enabled = True
         Finally
             MyConnection.Close()
-            toUser.Clear()
+            ds.Clear()
             MyConnection.Dispose()
             GC.Collect()
         End Try
