@@ -26,13 +26,13 @@ Partial Public Class KMU702
 
     Sub CreateGrid()
         Dim ts1 As New DataGridTableStyle
-        Dim ColumnStrUl1 As New DataGridTextBoxColumn
-        Dim ColumnMemo1 As New DataGridTextBoxColumn
+        Dim ColumnStyle0 As New DataGridTextBoxColumn
+        Dim ColumnStyle4 As New DataGridTextBoxColumn
         Dim ColumnStyle1 As New DataGridTextBoxColumn
         Dim ColumnStyle2 As New DataGridTextBoxColumn
         Dim ColumnStyle3 As New DataGridTextBoxColumn
 
-        With ColumnStrUl1
+        With ColumnStyle0
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = ""
@@ -50,7 +50,7 @@ Partial Public Class KMU702
             .Width = CInt(0.3458333333333333 * Screen.PrimaryScreen.Bounds.Width)
         End With
 
-        With ColumnStyle3
+        With ColumnStyle2
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = ""
@@ -60,7 +60,7 @@ Partial Public Class KMU702
             .Width = 0
         End With
 
-        With ColumnStyle2
+        With ColumnStyle3
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = "品名"
@@ -68,7 +68,7 @@ Partial Public Class KMU702
             .Width = CInt(0.5 * Screen.PrimaryScreen.Bounds.Width)
         End With
 
-        With ColumnMemo1
+        With ColumnStyle4
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = ""
@@ -76,11 +76,11 @@ Partial Public Class KMU702
             .Width = 0
         End With
 
-        ts1.GridColumnStyles.Add(ColumnStrUl1)
+        ts1.GridColumnStyles.Add(ColumnStyle0)
         ts1.GridColumnStyles.Add(ColumnStyle1)
-        ts1.GridColumnStyles.Add(ColumnStyle3)
         ts1.GridColumnStyles.Add(ColumnStyle2)
-        ts1.GridColumnStyles.Add(ColumnMemo1)
+        ts1.GridColumnStyles.Add(ColumnStyle3)
+        ts1.GridColumnStyles.Add(ColumnStyle4)
         ' This must equal the table name "U54" used in RefreshGrid's Fill, or the column styles
         ' are not applied.
         ts1.MappingName = "U54"
@@ -119,7 +119,7 @@ Partial Public Class KMU702
         ' An empty grid stops here before the confirm dialog is shown. The grid always has a table
         ' because Load calls RefreshGrid.
         If CType(Grid1.DataSource, DataTable).Rows.Count <= 0 Then
-            MsgBox("目前無儲位資料可上傳!!", 0)
+            MsgBox("目前無儲位資料可上傳!!")
             Exit Sub
         End If
         Call ralmevoPDA_log("***儲位上傳作業開始(依儲位)***", 1)
@@ -170,7 +170,7 @@ Partial Public Class KMU702
 
                 ProgressBar1.Maximum = 100
                 ProgressBar1.Value = 1
-                MsgBox("讀取儲位資料失敗!!", 0)
+                MsgBox("讀取儲位資料失敗!!")
                 Call ralmevoPDA_log("讀取儲位資料失敗", 0)
                 Call ralmevoPDA_log("***儲位上傳作業結束(依儲位)***", 2)
                 cn.Close()
@@ -188,7 +188,7 @@ Partial Public Class KMU702
 
                 ProgressBar1.Maximum = 100
                 ProgressBar1.Value = 1
-                MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!", 0)
+                MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
                 Call ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
                 Call ralmevoPDA_log("***儲位上傳作業結束(依儲位)***", 2)
                 Exit Sub
@@ -246,7 +246,7 @@ Partial Public Class KMU702
 
                 ProgressBar1.Visible = False
                 Me.Enabled = True
-                MsgBox("儲位資料上傳完成!!", 0)
+                MsgBox("儲位資料上傳完成!!")
 
                 Call ralmevoPDA_log("上傳完成，系統刪除儲位資料", 0)
 
@@ -268,7 +268,7 @@ Partial Public Class KMU702
 
                 ProgressBar1.Maximum = 100
                 ProgressBar1.Value = 1
-                MsgBox("儲位資料上傳失敗!!", 0)
+                MsgBox("儲位資料上傳失敗!!")
                 Call ralmevoPDA_log("儲位資料上傳失敗", 0)
                 Call ralmevoPDA_log("***儲位上傳作業結束(依儲位)***", 2)
                 conS.Close()
@@ -319,7 +319,7 @@ Partial Public Class KMU702
     Private Sub U54_02_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles U54_02.KeyDown
         If e.KeyCode = Keys.Enter Then
             If U54_02.Text.Trim = "" Then
-                MsgBox("儲位不可空白!!", 0)
+                MsgBox("儲位不可空白!!")
                 U54_02.Focus()
                 Exit Sub
             End If
@@ -343,30 +343,30 @@ Partial Public Class KMU702
             ' An item is added to the location shown in U54_02A, not to the text in the entry box,
             ' so a location must have been entered first.
             If U54_02A.Text.Trim = "" Then
-                MsgBox("儲位不可空白!!", 0)
+                MsgBox("儲位不可空白!!")
                 U54_02.Focus()
                 Exit Sub
             End If
 
-            Dim S1 As String = String_ReturnCe("select U52_04 from U52 where U52_04='" & U52_04.Text.Trim.Replace("'", "''") & "'")
-            Dim ULS1 As String = ""
-            Dim BU01 As String
+            Dim barcode As String = String_ReturnCe("select U52_04 from U52 where U52_04='" & U52_04.Text.Trim.Replace("'", "''") & "'")
+            Dim sql As String = ""
+            Dim itemNo As String
 
-            If S1 = "" Then
-                MsgBox("查無該條碼品項!!", 0)
+            If barcode = "" Then
+                MsgBox("查無該條碼品項!!")
                 U52_04.Text = ""
                 U52_04.Focus()
                 Exit Sub
             End If
 
-            BU01 = String_ReturnCe("select U52_01 from U52 where U52_04='" & U52_04.Text.Trim.Replace("'", "''") & "'")
+            itemNo = String_ReturnCe("select U52_01 from U52 where U52_04='" & U52_04.Text.Trim.Replace("'", "''") & "'")
 
             ' The same item may appear only once per U54_00, U54_00A and location, so a repeated
             ' scan is refused.
-            If String_ReturnCe("select U54_02 from U54A where U54_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and U54_00A='" & Form1.U50_00A.Text.Trim.Replace("'", "''") & "' and U54_01='" & BU01.Trim.Replace("'", "''") & _
+            If String_ReturnCe("select U54_02 from U54A where U54_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and U54_00A='" & Form1.U50_00A.Text.Trim.Replace("'", "''") & "' and U54_01='" & itemNo.Trim.Replace("'", "''") & _
                          "' and U54_02='" & U54_02A.Text.Trim.Replace("'", "''") & "'") <> "" Then
 
-                MsgBox("該品項已存在!!", 0)
+                MsgBox("該品項已存在!!")
                 U52_04.Text = ""
                 U52_04.Focus()
                 Exit Sub
@@ -375,13 +375,13 @@ Partial Public Class KMU702
 
             ' New rows are marked added ("1") and ticked ("Y") and take the local time as U54_03,
             ' which is later sent as U15_03.
-            ULS1 = "insert U54A (U54_00,U54_00A,U54_01,U54_02,U54_03,U54_new,U54_chk) " & _
+            sql = "insert U54A (U54_00,U54_00A,U54_01,U54_02,U54_03,U54_new,U54_chk) " & _
                     "values ('" & Form1.Inc.Text.Trim.Replace("'", "''") & "',@key1,@key2,@key3,getdate(),'1','Y') "
-            Call DataChang(ULS1, Form1.U50_00A.Text.Trim, BU01.Trim, U54_02A.Text.Trim)
+            Call DataChang(sql, Form1.U50_00A.Text.Trim, itemNo.Trim, U54_02A.Text.Trim)
 
             RefreshGrid()
 
-            SetGridCurrentCell(BU01.Trim, 2)
+            SetGridCurrentCell(itemNo.Trim, 2)
 
             U52_04.Text = ""
             U52_04.Focus()
@@ -420,7 +420,7 @@ Partial Public Class KMU702
             ProgressBar1.Visible = False
 
             ProgressBar1.Value = 1
-            MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!", 0)
+            MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             Call ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
             cnS.Close()
             Exit Sub
@@ -510,16 +510,16 @@ Partial Public Class KMU702
 
     Private Sub SetGridCurrentCell(ByVal Key As String, ByVal index As Integer)
         Dim i As Integer
-        Dim Po As Boolean = False
+        Dim Found As Boolean = False
 
         If Key <> "" Then
             For i = 0 To CType(Grid1.DataSource, DataTable).Rows.Count - 1
-                ' Column 2 is the zero-width U54_01 column in the table style order. Po lets only
+                ' Column 2 is the zero-width U54_01 column in the table style order. Found lets only
                 ' the first matching row be selected, and every other row is unselected.
-                If Grid1.Item(i, index).ToString.Trim = Key.Trim And Po = False Then
+                If Grid1.Item(i, index).ToString.Trim = Key.Trim And Found = False Then
                     Grid1.CurrentRowIndex = i
                     Grid1.Select(i)
-                    Po = True
+                    Found = True
                 Else
                     Grid1.UnSelect(i)
                 End If
@@ -535,7 +535,7 @@ Partial Public Class KMU702
         Dim listitem As ListBox
         Dim i As Integer
         Dim cell As New DataGridCell
-        Dim Ss1 As String
+        Dim sql As String
 
         openwin.Key.Text = "U52"
         openwin.ShowDialog()
@@ -570,10 +570,9 @@ Partial Public Class KMU702
                 ' progress bar, so it still ends at Maximum.
                 If String_ReturnCe("select U54_02 from U54A where U54_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and U54_00A='" & Form1.U50_00A.Text.Trim.Replace("'", "''") & "' and U54_01='" & U52_01.Text.Replace("'", "''") & _
                                    "' and U54_02='" & U54_02A.Text.Trim.Replace("'", "''") & "'") = "" Then
-                    Ss1 = ""
-                    Ss1 = "insert U54A (U54_00,U54_00A,U54_01,U54_02,U54_03,U54_new,U54_chk) " & _
+                    sql = "insert U54A (U54_00,U54_00A,U54_01,U54_02,U54_03,U54_new,U54_chk) " & _
                             "values ('" & Form1.Inc.Text.Trim.Replace("'", "''") & "',@key1,@key2,@key3,getdate(),'1','Y') "
-                    Call DataChang(Ss1, Form1.U50_00A.Text.Trim, U52_01.Text.Trim, U54_02A.Text.Trim)
+                    Call DataChang(sql, Form1.U50_00A.Text.Trim, U52_01.Text.Trim, U54_02A.Text.Trim)
 
                 End If
 
