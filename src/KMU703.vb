@@ -46,7 +46,7 @@ Public Class KMU703
             .Width = 0.075 * (Screen.PrimaryScreen.Bounds.Width)  '18
         End With
 
-        With TxtboxColumn2
+        With TxtboxColumn3
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = "品名"
@@ -54,7 +54,7 @@ Public Class KMU703
             .Width = 0.3625 * (Screen.PrimaryScreen.Bounds.Width)  '87
         End With
 
-        With TxtboxColumn1
+        With TxtboxColumn2
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = ""
@@ -64,7 +64,7 @@ Public Class KMU703
             .Width = 0
         End With
 
-        With TxtboxColumn3
+        With TxtboxColumn1
             .Format = ""
             .FormatInfo = Nothing
             .HeaderText = "條碼"
@@ -82,9 +82,9 @@ Public Class KMU703
 
         MyTableStyle = New DataGridTableStyle
         MyTableStyle.GridColumnStyles.Add(TxtboxColumn0)
-        MyTableStyle.GridColumnStyles.Add(TxtboxColumn3)
         MyTableStyle.GridColumnStyles.Add(TxtboxColumn1)
         MyTableStyle.GridColumnStyles.Add(TxtboxColumn2)
+        MyTableStyle.GridColumnStyles.Add(TxtboxColumn3)
         MyTableStyle.GridColumnStyles.Add(TxtboxColumn4)
         MyTableStyle.MappingName = "U52B"
         Grid1.TableStyles.Add(MyTableStyle)
@@ -104,7 +104,6 @@ Public Class KMU703
 
         sqlconnect.Open()
 
-        sqlstring = ""
         ' The left join keeps entries whose item is not in U52. U52_08 shows only 'Y' or blank,
         ' including for null. Ordering by U52B_02 lists entries in the order they were added.
         sqlstring = "select '刪' del,U52_01,U52_02,U52_04,(case U52_08 when 'Y' then 'Y' else '' end) U52_08 from U52B left join U52 on U52_01=U52B_01 where U52B_00=@U52B_00 order by U52B_02 "
@@ -173,14 +172,14 @@ Public Class KMU703
                 Exit Sub
             End Try
             ' Batch numbers run per day. The next one is today's highest U17_01 plus 1.
-            Dim sql As String = String_Return("select max(U17_01) from U17 where U17_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and convert(varchar,U17_02,111)=convert(varchar,getdate(),111) ")
-            If sql = "" Then
+            Dim batchNo As String = String_Return("select max(U17_01) from U17 where U17_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and convert(varchar,U17_02,111)=convert(varchar,getdate(),111) ")
+            If batchNo = "" Then
                 ' With no batch today, the number is yyyymmdd followed by 001, cut to its last
                 ' nine characters, giving yymmdd001. Nine digits stay below Integer's
                 ' 2,147,483,647, so CInt above cannot overflow.
-                sql = String_Return("select right(replace(convert(varchar,getdate(),111),'/','')+'001',9) ")
+                batchNo = String_Return("select right(replace(convert(varchar,getdate(),111),'/','')+'001',9) ")
             Else
-                sql = CInt(sql) + 1
+                batchNo = CInt(batchNo) + 1
             End If
 
             Dim connect As New SqlClient.SqlConnection(ConnectString)
@@ -208,7 +207,7 @@ Public Class KMU703
                 ' U17_04 numbers the lines of the batch from 1 in read order.
                 Dim RowsNum As Integer = 1
                 Dim row As DataRow
-                ralmevoPDA_log("缺貨批號：" & sql, 0)
+                ralmevoPDA_log("缺貨批號：" & batchNo, 0)
                 For Each row In DsA.Tables("U52B").Rows
                     cmd.CommandText = "insert U17 " & _
                     "(U17_00" & _
@@ -241,7 +240,7 @@ Public Class KMU703
                     cmd.Parameters.Clear()
                     cmd.Parameters.Add("@U17_00", SqlDbType.NVarChar).Value = CStr(row("U52B_00"))
                     cmd.Parameters.Add("@U17_00A", SqlDbType.NVarChar).Value = Form1.U50_00A.Text.Trim
-                    cmd.Parameters.Add("@U17_01", SqlDbType.NVarChar).Value = sql
+                    cmd.Parameters.Add("@U17_01", SqlDbType.NVarChar).Value = batchNo
                     cmd.Parameters.Add("@U17_04", SqlDbType.Int).Value = RowsNum
                     cmd.Parameters.Add("@U17_05", SqlDbType.NVarChar).Value = CStr(row("U52B_01"))
                     ' U52_05 comes from the left join. For an item missing from U52 it is DBNull,
@@ -320,7 +319,7 @@ Public Class KMU703
 
     Private Sub U52_04_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles U52_04.KeyDown
         Dim sql As String
-        Dim sql2 As String
+        Dim maxSeq As String
         Dim No As String
         If e.KeyCode = Keys.Enter Then
             ' The barcode must exist in the local item table before anything is added.
@@ -343,18 +342,17 @@ Public Class KMU703
 
             ' The sequence is the highest U52B_02 across all rows regardless of U52B_00, plus 1.
             ' An empty table starts at 1.
-            sql2 = String_ReturnCe("select max(U52B_02) from U52B where 1=1 ")
-            If sql2 = "" Then
-                sql2 = "0"
+            maxSeq = String_ReturnCe("select max(U52B_02) from U52B where 1=1 ")
+            If maxSeq = "" Then
+                maxSeq = "0"
             End If
 
-            sql = ""
             sql = "insert U52B " & _
             "(U52B_00,U52B_01,U52B_02) " & _
             "values " & _
             "(@key1,@key2,@key3) "
 
-            DataChang(sql, Form1.Inc.Text.Trim, No.Trim, CInt(sql2) + 1)
+            DataChang(sql, Form1.Inc.Text.Trim, No.Trim, CInt(maxSeq) + 1)
             RefreshGrid()
             SetGridCurrentCell(No.Trim, 2, True)
             U52_04.Text = ""
@@ -365,15 +363,15 @@ Public Class KMU703
 
     Private Sub btnOpWin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpWin.Click
         U52_04.Text = ""
-        Dim Index As New openwin
+        Dim openwin As New openwin
 
-        Index.Key.Text = "U52"
-        Index.ShowDialog()
+        openwin.Key.Text = "U52"
+        openwin.ShowDialog()
 
         Dim i As Integer
         Dim sql As String
-        Dim sql2 As String
-        If Index.YN.Text.Trim = "Y" Then
+        Dim maxSeq As String
+        If openwin.YN.Text.Trim = "Y" Then
             Me.Refresh()
             Me.Enabled = False
             ProgressBar1.Value = 0
@@ -381,17 +379,17 @@ Public Class KMU703
             Dim ListBox As New ListBox
             ListBox.Items.Clear()
 
-            For i = 0 To CType(Index.Grid1.DataSource, DataTable).Rows.Count - 1
+            For i = 0 To CType(openwin.Grid1.DataSource, DataTable).Rows.Count - 1
                 ' Column 0 holds "V" for checked rows, and column 1 holds the item number.
-                If Index.Grid1(i, 0).ToString.Trim = "V" Then
-                    ListBox.Items.Add(Index.Grid1(i, 1).ToString.Trim)
+                If openwin.Grid1(i, 0).ToString.Trim = "V" Then
+                    ListBox.Items.Add(openwin.Grid1(i, 1).ToString.Trim)
                 End If
             Next
             ProgressBar1.Maximum = ListBox.Items.Count
 
-            sql2 = String_ReturnCe("select max(U52B_02) from U52B where 1=1 ")
-            If sql2 = "" Then
-                sql2 = "0"
+            maxSeq = String_ReturnCe("select max(U52B_02) from U52B where 1=1 ")
+            If maxSeq = "" Then
+                maxSeq = "0"
             End If
             sql = "insert U52B " & _
             "(U52B_00,U52B_01,U52B_02) " & _
@@ -401,7 +399,7 @@ Public Class KMU703
             ' appear, but the checked order is kept.
             For i = 0 To ListBox.Items.Count - 1
                 If String_ReturnCe("select U52B_01 from U52B where U52B_00='" & Form1.Inc.Text.Trim.Replace("'", "''") & "' and U52B_01='" & ListBox.Items.Item(i).ToString.Trim.Replace("'", "''") & "'") = "" Then
-                    DataChang(sql, Form1.Inc.Text.Trim, ListBox.Items.Item(i).ToString.Trim, CInt(sql2) + 1 + i)
+                    DataChang(sql, Form1.Inc.Text.Trim, ListBox.Items.Item(i).ToString.Trim, CInt(maxSeq) + 1 + i)
                 End If
                 ProgressBar1.Value += 1
             Next
@@ -424,33 +422,24 @@ Public Class KMU703
             U52_04.Focus()
         End If
 
-        Index.Dispose()
+        openwin.Dispose()
 
     End Sub
 
     Private Sub Grid1_Clicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Grid1.Click
         Try
-            Dim Index As request
+            Dim request As request
             Dim sql As String
             Dim No As Integer
-            Dim No2 As Integer
             Dim MyGridSel As DataGridCell
-            Dim MyGridSel2 As DataGridCell
-            Dim CellParts() As String
-            Dim ColumnParts() As String
-            Dim ColumnValue() As String
-            ' DataGridCell text has the form "{RowNumber = r, ColumnNumber = c}". The part after
-            ' the comma, between "=" and "}", is the column number.
-            CellParts = Grid1.CurrentCell.ToString.Trim.Split(","c)
-            ColumnParts = CellParts(1).Split("="c)
-            ColumnValue = ColumnParts(1).Split("}"c)
-            If ColumnValue(0).Trim = "0" Then
-                Index = New request
-                Index.Msg2.Text = "確定要刪除該品項?"
+            ' Column 0 is the del column, and a tap there deletes the line.
+            If Grid1.CurrentCell.ColumnNumber = 0 Then
+                request = New request
+                request.Msg2.Text = "確定要刪除該品項?"
                 ' DataTable column 2 is U52_02 (name), and column 1 is U52_01, the delete key.
-                Index.Msg.Text = "[" & CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(2).ToString.Trim & "]"
-                Index.ShowDialog()
-                If Index.YN.Text.Trim = "Y" Then
+                request.Msg.Text = "[" & CType(Grid1.DataSource, DataTable).Rows(Grid1.CurrentRowIndex).Item(2).ToString.Trim & "]"
+                request.ShowDialog()
+                If request.YN.Text.Trim = "Y" Then
                     Me.Refresh()
                     No = Grid1.CurrentRowIndex
                     Grid1.Enabled = False
@@ -467,20 +456,20 @@ Public Class KMU703
                     Grid1.Enabled = True
                 Else
                     Me.Refresh()
-                    No2 = Grid1.CurrentRowIndex
+                    No = Grid1.CurrentRowIndex
                     Grid1.Enabled = False
-                    MyGridSel2.ColumnNumber = 1
-                    MyGridSel2.RowNumber = 0
-                    Grid1.CurrentCell = MyGridSel2
-                    Grid1.Select(No2)
+                    MyGridSel.ColumnNumber = 1
+                    MyGridSel.RowNumber = 0
+                    Grid1.CurrentCell = MyGridSel
+                    Grid1.Select(No)
                     Grid1.Enabled = True
                 End If
-                Index.Dispose()
+                request.Dispose()
             Else
                 Grid1.Select(Grid1.CurrentRowIndex)
             End If
         Catch ex As Exception
-            ' Any failure, such as parsing on an empty grid, only restores the grid so it stays
+            ' Any failure, such as a tap on an empty grid, only restores the grid so it stays
             ' usable.
             Grid1.Enabled = True
         End Try
