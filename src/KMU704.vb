@@ -46,7 +46,6 @@ Public Class KMU704
         End If
         conn.Open() '開啟連線
 
-        sql = ""
         sql = "select U56_04,U53_03 from U56 left join U53 on U56_04=U53_01 where U56_00='" & Form1.Inc.Text.Trim & "' "
 
         da = New SqlCeDataAdapter(sql, conn)
@@ -76,21 +75,20 @@ Public Class KMU704
         Dim TableStyleUp As New DataGridTableStyle
 
         '建立 dataGridTableStyle 的物件
-        Dim CboStyleUp2 As New DataGridTextBoxColumn  '將 ColumnStyle define 出來
+        Dim colStyleUp20 As New DataGridTextBoxColumn  '將 ColumnStyle define 出來
         Dim colStyleUp21 As New DataGridTextBoxColumn
         Dim colStyleUp22 As New DataGridTextBoxColumn
         Dim colStyleUp23 As New DataGridTextBoxColumn
         Dim colStyleUp24 As New DataGridTextBoxColumn
         Dim colStyleUp25 As New DataGridTextBoxColumn
-        Dim colStyleUp26 As New DataGridTextBoxColumn
 
-        CboStyleUp2.Format = ""
-        CboStyleUp2.FormatInfo = Nothing
-        CboStyleUp2.HeaderText = ""
-        CboStyleUp2.MappingName = "del"
+        colStyleUp20.Format = ""
+        colStyleUp20.FormatInfo = Nothing
+        colStyleUp20.HeaderText = ""
+        colStyleUp20.MappingName = "del"
         ' Widths are fractions of the screen width. On 240 pixels these give 18, 85, 82, 47 and 35
         ' pixels.
-        CboStyleUp2.Width = Screen.PrimaryScreen.Bounds.Width * 0.075
+        colStyleUp20.Width = Screen.PrimaryScreen.Bounds.Width * 0.075
 
         colStyleUp21.Format = ""
         colStyleUp21.FormatInfo = Nothing
@@ -111,11 +109,11 @@ Public Class KMU704
         colStyleUp23.MappingName = "U52_02"
         colStyleUp23.Width = Screen.PrimaryScreen.Bounds.Width * 0.34166666666666667
 
-        colStyleUp26.Format = ""
-        colStyleUp26.FormatInfo = Nothing
-        colStyleUp26.HeaderText = "數量"
-        colStyleUp26.MappingName = "U57_52"
-        colStyleUp26.Width = Screen.PrimaryScreen.Bounds.Width * 0.19583333333333333
+        colStyleUp24.Format = ""
+        colStyleUp24.FormatInfo = Nothing
+        colStyleUp24.HeaderText = "數量"
+        colStyleUp24.MappingName = "U57_52"
+        colStyleUp24.Width = Screen.PrimaryScreen.Bounds.Width * 0.19583333333333333
 
         colStyleUp25.Format = ""
         colStyleUp25.FormatInfo = Nothing
@@ -123,11 +121,11 @@ Public Class KMU704
         colStyleUp25.MappingName = "U52_05A"
         colStyleUp25.Width = Screen.PrimaryScreen.Bounds.Width * 0.14583333333333334
         '將 ColumnStyle 放到 dataGridTableStyle 中的資料行的集合裡 
-        TableStyleUp.GridColumnStyles.Add(CboStyleUp2)
+        TableStyleUp.GridColumnStyles.Add(colStyleUp20)
         TableStyleUp.GridColumnStyles.Add(colStyleUp21)
         TableStyleUp.GridColumnStyles.Add(colStyleUp22)
         TableStyleUp.GridColumnStyles.Add(colStyleUp23)
-        TableStyleUp.GridColumnStyles.Add(colStyleUp26)
+        TableStyleUp.GridColumnStyles.Add(colStyleUp24)
         TableStyleUp.GridColumnStyles.Add(colStyleUp25)
         ' This must match the table name used in da.Fill in RefreshGrid, or the grid ignores these
         ' column styles.
@@ -150,7 +148,6 @@ Public Class KMU704
         End If
         conn.Open() '開啟連線
 
-        sql = ""
         ' The constant '刪' fills the del column that the user taps to delete a line.
         sql = "select '刪' del,U52_01,U52_02,U52_04,U52_05A,U57_52 from U57 left join U52 on U52_01=U57_05 where U57_00='" & Form1.Inc.Text.Trim & "' "
 
@@ -241,10 +238,10 @@ Public Class KMU704
                 key1 = CStr(CInt(key1) + 1)
             End If
 
-            Dim connCE As New SqlConnection(ConnectString())
+            Dim connServer As New SqlConnection(ConnectString())
             ralmevoPDA_log("建立上傳連線", 0)
             Try
-                connCE.Open()
+                connServer.Open()
             Catch ex As Exception
                 Me.Enabled = True
                 ProgressBar1.Visible = False
@@ -259,23 +256,23 @@ Public Class KMU704
             Dim tran As SqlTransaction
             ' All U19 lines and the U18 header go in one transaction. A failure anywhere rolls
             ' them all back, and the local data is untouched, so the upload can be repeated.
-            tran = connCE.BeginTransaction '異動開始
+            tran = connServer.BeginTransaction '異動開始
 
             Try
                 Dim index As Integer = 0
 
                 Dim SqlCmd As SqlCommand
-                SqlCmd = New SqlCommand(String.Empty, connCE)
+                SqlCmd = New SqlCommand(String.Empty, connServer)
                 SqlCmd.Transaction = tran
 
                 ralmevoPDA_log("點收單號：" & key1, 0)
 
-                For Each dedr As DataRow In ds.Tables("U57").Rows
+                For Each dr As DataRow In ds.Tables("U57").Rows
                     index = index + 1
 
                     ' ScalarServer opens its own connection, so this lookup runs outside the
                     ' upload transaction. With no matching I09 row the factor defaults to 1.
-                    Dim I09_56 As String = ScalarServer("select I09_56 from I09 where I09_00=@p0 and I09_01=@p1 and I09_51=@p2", Form1.Inc.Text.Trim, CStr(dedr.Item("U57_05")), CStr(dedr.Item("U52_05")))
+                    Dim I09_56 As String = ScalarServer("select I09_56 from I09 where I09_00=@p0 and I09_01=@p1 and I09_51=@p2", Form1.Inc.Text.Trim, CStr(dr.Item("U57_05")), CStr(dr.Item("U52_05")))
                     If I09_56 = "" Then
                         I09_56 = "1"
                     End If
@@ -285,25 +282,25 @@ Public Class KMU704
                     ' the time as yyyy-mm-dd hh:mi:ss (19 characters).
                     SqlCmd.CommandText = "insert U19 (U19_00,U19_01,U19_02,U19_04,U19_05,U19_06,U19_07,U19_08,U19_09,U19_10,U19_52,U19_55,U19_96,U19_97)values (@U19_00,@U19_01,CONVERT(char(10), getdate(), 111),@U19_04,@U19_05,@U19_06,@U19_07,@U19_08,@U19_09,@U19_10,@U19_52,@U19_55,@U19_96,CONVERT(char(19), getdate(), 120))"
                     SqlCmd.Parameters.Clear()
-                    SqlCmd.Parameters.Add("@U19_00", SqlDbType.NVarChar).Value = CStr(dedr.Item("U57_00"))
+                    SqlCmd.Parameters.Add("@U19_00", SqlDbType.NVarChar).Value = CStr(dr.Item("U57_00"))
                     SqlCmd.Parameters.Add("@U19_01", SqlDbType.NVarChar).Value = key1
                     ' index gives each U19 line its position, starting at 1.
                     SqlCmd.Parameters.Add("@U19_04", SqlDbType.Int).Value = index
-                    SqlCmd.Parameters.Add("@U19_05", SqlDbType.NVarChar).Value = CStr(dedr.Item("U57_05"))
+                    SqlCmd.Parameters.Add("@U19_05", SqlDbType.NVarChar).Value = CStr(dr.Item("U57_05"))
                     SqlCmd.Parameters.Add("@U19_06", SqlDbType.NVarChar).Value = ""
-                    SqlCmd.Parameters.Add("@U19_07", SqlDbType.NVarChar).Value = CStr(dedr.Item("U52_05"))
+                    SqlCmd.Parameters.Add("@U19_07", SqlDbType.NVarChar).Value = CStr(dr.Item("U52_05"))
                     SqlCmd.Parameters.Add("@U19_08", SqlDbType.NVarChar).Value = ""
                     SqlCmd.Parameters.Add("@U19_09", SqlDbType.NVarChar).Value = "0" 'point
                     SqlCmd.Parameters.Add("@U19_10", SqlDbType.NVarChar).Value = "0"
-                    SqlCmd.Parameters.Add("@U19_52", SqlDbType.Decimal).Value = CDec(dedr.Item("U57_52")) 'number
+                    SqlCmd.Parameters.Add("@U19_52", SqlDbType.Decimal).Value = CDec(dr.Item("U57_52")) 'number
                     ' This is the quantity times the I09_56 factor, e.g. 3 counted with a factor
                     ' of 12 stores 36. A non-numeric factor throws here and rolls back the whole
                     ' upload.
-                    SqlCmd.Parameters.Add("@U19_55", SqlDbType.Decimal).Value = CDec(dedr.Item("U57_52")) * CDec(I09_56) 'number2
+                    SqlCmd.Parameters.Add("@U19_55", SqlDbType.Decimal).Value = CDec(dr.Item("U57_52")) * CDec(I09_56) 'number2
                     SqlCmd.Parameters.Add("@U19_96", SqlDbType.NVarChar).Value = Form1.UserID.Text.Trim
                     SqlCmd.ExecuteNonQuery()
 
-                    ralmevoPDA_log("品號：" & CStr(dedr.Item("U57_05")) & " 數量：" & CStr(dedr.Item("U57_52")) & " 已上傳", 0)
+                    ralmevoPDA_log("品號：" & CStr(dr.Item("U57_05")) & " 數量：" & CStr(dr.Item("U57_52")) & " 已上傳", 0)
 
                     ProgressBar1.Value = ProgressBar1.Value + 1
 
@@ -360,9 +357,9 @@ Public Class KMU704
                 ralmevoPDA_log("***點收上傳作業結束***", 2)
                 Exit Sub
             Finally
-                connCE.Close() 'Finally 表示無論如何一定要關閉連線
+                connServer.Close() 'Finally 表示無論如何一定要關閉連線
                 ds.Clear() '記得清清憶體內的DataSet
-                connCE.Dispose()
+                connServer.Dispose()
                 System.GC.Collect() '呼叫資源收集
             End Try
 
@@ -473,7 +470,6 @@ Public Class KMU704
                 U56_04A.Text = key2.Trim
             End If
 
-            sql = ""
             sql = "insert U56 (U56_00,U56_01,U56_02,U56_04,U56_08) values ('" & Form1.Inc.Text.Trim & "',@key1,getdate(),@key2,@key3) "
             ' The header gets the same "tempKey" as the lines. Without that the upload query finds
             ' no lines.
@@ -545,7 +541,6 @@ Public Class KMU704
                 End If
             Next
 
-            sql = ""
             sql = "insert U56 (U56_00,U56_01,U56_02,U56_04,U56_08) values ('" & Form1.Inc.Text.Trim & "',@key1,getdate(),@key2,@key3) "
             DataChang(sql, "tempKey", U56_04.Text.Trim, Form1.UserID2.Text.Trim)
 
@@ -645,13 +640,8 @@ Public Class KMU704
         Dim key2 As Integer
 
         Try
-            ' CurrentCell.ToString gives "{RowNumber=r, ColumnNumber=c}", so the second comma part
-            ' holds the column number. Column 0 is the "del" column from CreateGrid, and a click
-            ' there deletes the row.
-            Dim findRN As String = Grid1.CurrentCell.ToString().Trim() '找到目前行數 形式 {RowNumber=4, ColumnNumber=0}
-            Dim findRN2 As String = findRN.Split(","c)(1) '再取一次 形式 ColumnNumber=0}
-            Dim findRN3 As String = findRN2.Split("="c)(1) '再取一次 形式 0}
-            If findRN3.Split("}"c)(0).Trim = "0" Then '/***刪除***/
+            ' Column 0 is the "del" column from CreateGrid, and a click there deletes the row.
+            If Grid1.CurrentCell.ColumnNumber = 0 Then '/***刪除***/
                 ' CurrentCellChanged fires while the grid is refreshed. With IsDelete at "1" it
                 ' leaves the input fields alone. Every path out of this block, including the
                 ' Catch, must set it back to "0".
@@ -687,14 +677,9 @@ Public Class KMU704
 
 #Region "選取單行時，帶出資料"
     Private Sub Grid1_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Grid1.CurrentCellChanged
-        Dim findRN As String = Grid1.CurrentCell.ToString().Trim()
-
-        Dim findRN2 As String = findRN.Split(","c)(1)
-        Dim findRN3 As String = findRN2.Split("="c)(1)
-
         ' Only a click outside the delete column, and not during a delete, loads the row for
         ' editing.
-        If findRN3.Split("}"c)(0).Trim <> "0" And IsDelete.Text = "0" Then '只有按數字才能編輯
+        If Grid1.CurrentCell.ColumnNumber <> 0 And IsDelete.Text = "0" Then '只有按數字才能編輯
             ' If the row is already loaded, the fields are left as they are, so clicking the same
             ' row again keeps a quantity being typed.
             If U52_01.Text.Trim <> Grid1.Item(Grid1.CurrentRowIndex, 2).ToString.Trim Then
