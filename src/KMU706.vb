@@ -50,11 +50,11 @@ Public Class KMU706
 
     End Sub
     Public Sub CreateGrid()
-        Dim SalesTableStyle As DataGridTableStyle
+        Dim LocationTableStyle As DataGridTableStyle
         Dim NameColumnStyle As New DataGridTextBoxColumn
-        Dim QuantityColumnStyle1 As New DataGridTextBoxColumn
-        Dim QuantityColumnStyle2 As New DataGridTextBoxColumn
-        Dim QuantityColumnStyle4 As New DataGridTextBoxColumn
+        Dim ItemColumnStyle As New DataGridTextBoxColumn
+        Dim BarcodeColumnStyle As New DataGridTextBoxColumn
+        Dim LocationColumnStyle As New DataGridTextBoxColumn
 
 
         NameColumnStyle.Format = ""
@@ -66,40 +66,40 @@ Public Class KMU706
         NameColumnStyle.Width = CInt(0.4041666666666667 * Screen.PrimaryScreen.Bounds.Width)
 
 
-        QuantityColumnStyle1.Format = ""
-        QuantityColumnStyle1.FormatInfo = Nothing
-        QuantityColumnStyle1.HeaderText = ""
-        QuantityColumnStyle1.MappingName = "U52_01"
+        ItemColumnStyle.Format = ""
+        ItemColumnStyle.FormatInfo = Nothing
+        ItemColumnStyle.HeaderText = ""
+        ItemColumnStyle.MappingName = "U52_01"
         ' Width 0 hides U52_01 but keeps it at column index 1, where Grid1.Item(I, 1) reads it.
-        QuantityColumnStyle1.Width = 0
+        ItemColumnStyle.Width = 0
 
 
 
-        QuantityColumnStyle2.Format = ""
-        QuantityColumnStyle2.FormatInfo = Nothing
-        QuantityColumnStyle2.HeaderText = "條碼"
-        QuantityColumnStyle2.MappingName = "U52_04"
-        QuantityColumnStyle2.Width = CInt(0.3541666666666667 * Screen.PrimaryScreen.Bounds.Width)
+        BarcodeColumnStyle.Format = ""
+        BarcodeColumnStyle.FormatInfo = Nothing
+        BarcodeColumnStyle.HeaderText = "條碼"
+        BarcodeColumnStyle.MappingName = "U52_04"
+        BarcodeColumnStyle.Width = CInt(0.3541666666666667 * Screen.PrimaryScreen.Bounds.Width)
 
 
-        QuantityColumnStyle4.Format = ""
-        QuantityColumnStyle4.FormatInfo = Nothing
-        QuantityColumnStyle4.HeaderText = "儲位"
-        QuantityColumnStyle4.MappingName = "U54_02"
-        QuantityColumnStyle4.Width = CInt(0.16666666666666666 * Screen.PrimaryScreen.Bounds.Width)
-        SalesTableStyle = New DataGridTableStyle
+        LocationColumnStyle.Format = ""
+        LocationColumnStyle.FormatInfo = Nothing
+        LocationColumnStyle.HeaderText = "儲位"
+        LocationColumnStyle.MappingName = "U54_02"
+        LocationColumnStyle.Width = CInt(0.16666666666666666 * Screen.PrimaryScreen.Bounds.Width)
+        LocationTableStyle = New DataGridTableStyle
         '最後加入顯示在Grid1內
-        SalesTableStyle.GridColumnStyles.Add(QuantityColumnStyle2)
+        LocationTableStyle.GridColumnStyles.Add(BarcodeColumnStyle)
         ' This order fixes the column indices read elsewhere. Moving U52_01 away from index 1
         ' breaks startup, selection and refresh.
-        SalesTableStyle.GridColumnStyles.Add(QuantityColumnStyle1)
-        SalesTableStyle.GridColumnStyles.Add(NameColumnStyle)
-        SalesTableStyle.GridColumnStyles.Add(QuantityColumnStyle4)
+        LocationTableStyle.GridColumnStyles.Add(ItemColumnStyle)
+        LocationTableStyle.GridColumnStyles.Add(NameColumnStyle)
+        LocationTableStyle.GridColumnStyles.Add(LocationColumnStyle)
 
         ' This must equal the table name given to Fill in RefreshGrid, or the style is not
         ' applied.
-        SalesTableStyle.MappingName = "U54B"
-        Grid1.TableStyles.Add(SalesTableStyle)
+        LocationTableStyle.MappingName = "U54B"
+        Grid1.TableStyles.Add(LocationTableStyle)
     End Sub
     Private Sub RefreshGrid()
 
@@ -282,28 +282,28 @@ Public Class KMU706
         ProgressBar1.Maximum = 100
         '把現在值先歸0
         ProgressBar1.Value = 0
-        Dim sqlmypcon As SqlConnection
-        Dim dt1 As New DataSet
-        sqlmypcon = New SqlConnection(ConnectString)
+        Dim sqlconn As SqlConnection
+        Dim ds As New DataSet
+        sqlconn = New SqlConnection(ConnectString)
         Try
-            sqlmypcon.Open()
-            Dim da As New SqlDataAdapter("select I08_00A,I08_01,I08_02,I08_03,I08_51 from I08 where I08_00=@I08_00 and I08_00A=@I08_00A and I08_01=@I08_01 ", sqlmypcon)
+            sqlconn.Open()
+            Dim da As New SqlDataAdapter("select I08_00A,I08_01,I08_02,I08_03,I08_51 from I08 where I08_00=@I08_00 and I08_00A=@I08_00A and I08_01=@I08_01 ", sqlconn)
             da.SelectCommand.Parameters.Add("@I08_00", SqlDbType.NVarChar).Value = Form1.Inc.Text.Trim
             da.SelectCommand.Parameters.Add("@I08_00A", SqlDbType.NVarChar).Value = Form1.U50_00A.Text.Trim
             da.SelectCommand.Parameters.Add("@I08_01", SqlDbType.NVarChar).Value = U52_01
-            da.Fill(dt1, "I08")
+            da.Fill(ds, "I08")
         Catch ex As Exception
             Me.Enabled = True
             ProgressBar1.Visible = False
             ProgressBar1.Value = 1
             MsgBox("連線失敗，請確認網路是否連線或主機IP、資料庫設定!!")
             ralmevoPDA_log("連線失敗，請確認網路是否連線或主機IP、資料庫設定", 0)
-            sqlmypcon.Close()
+            sqlconn.Close()
             Exit Sub
         End Try
 
 
-        sqlmypcon.Close()
+        sqlconn.Close()
 
         ' The local delete happens only after the server read succeeded, so a failed connection
         ' leaves the old cached rows in place.
@@ -322,12 +322,12 @@ Public Class KMU706
 
             ' One step per downloaded row. With zero rows the maximum is 0 and the loop does not
             ' run.
-            ProgressBar1.Maximum = dt1.Tables("I08").Rows.Count
+            ProgressBar1.Maximum = ds.Tables("I08").Rows.Count
 
             ' There is no column list, so the values must follow U54B's column order, with the
             ' last column filled by GETDATE().
             cmd.CommandText = "insert U54B values(@U54_00,@U54_00A,@U54_01,@U54_02,@U54_03,@U54_51,GETDATE()) "
-            For Each row In dt1.Tables("I08").Rows
+            For Each row In ds.Tables("I08").Rows
                 '新增
                 cmd.Parameters.Clear()
                 cmd.Parameters.Add("@U54_00", SqlDbType.NVarChar).Value = Form1.Inc.Text.Trim
@@ -351,7 +351,7 @@ Public Class KMU706
             Me.Enabled = True
         Finally
             conn.Close()
-            dt1.Clear()
+            ds.Clear()
             conn.Dispose()
             GC.Collect()
         End Try
