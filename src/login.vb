@@ -26,14 +26,14 @@ Public Class login
     Public Function Verify() As Integer
 
         Dim result As Integer = 0
-        Dim Ayes As String
+        Dim account As String
 
         Try
             ' An empty result means the trimmed account is not in U51. The password is checked
             ' only after the account is found, which lets the two failures show different
             ' messages.
-            Ayes = String_ReturnCe("select U51_01 from U51 where U51_01='" & TextBox1.Text.Trim.Replace("'", "''") & "' ")
-            If Ayes = "" Then
+            account = String_ReturnCe("select U51_01 from U51 where U51_01='" & TextBox1.Text.Trim.Replace("'", "''") & "' ")
+            If account = "" Then
                 Exit Try
             End If
 
@@ -94,11 +94,11 @@ Public Class login
         ' A failure to start Scan2Key is ignored, so it never blocks sign-in.
         Try
 
-            Dim myprogress As New Process
+            Dim myprocess As New Process
             Dim myInfo As New ProcessStartInfo
             myInfo.FileName = "\Windows\Scan2Key.exe"
-            myprogress.StartInfo = myInfo
-            myprogress.Start()
+            myprocess.StartInfo = myInfo
+            myprocess.Start()
 
         Catch ex As Exception
 

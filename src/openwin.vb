@@ -113,12 +113,12 @@ Public Class openwin
     Private Sub RefreshGrid(ByVal Load As Boolean)
         Me.Enabled = False
         Dim DA As SqlServerCe.SqlCeDataAdapter
-        Dim X As New SqlServerCe.SqlCeConnection(ConnectStringCe)
+        Dim conn As New SqlServerCe.SqlCeConnection(ConnectStringCe)
         Dim SQL1 As String
         Dim DS1 As New DataSet
         Dim CMD As New SqlServerCe.SqlCeCommand
         SQL1 = ""
-        X.Open()
+        conn.Open()
         Select Case Key.Text.Trim
             Case "U52"
                 ' "where 1=1" lets each optional filter start with "and". Each value is wrapped in
@@ -161,12 +161,12 @@ Public Class openwin
         End Select
 
         CMD.CommandText = SQL1
-        CMD.Connection = X
+        CMD.Connection = conn
         DA = New SqlServerCe.SqlCeDataAdapter(CMD)
         DA.Fill(DS1, "dsMain")
 
         Grid1.DataSource = DS1.Tables("dsMain")
-        X.Close()
+        conn.Close()
         Me.Enabled = True
         Grid1.Focus()
         If CType(Grid1.DataSource, DataTable).Rows.Count > 0 Then
