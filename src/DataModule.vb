@@ -340,7 +340,6 @@ Module DataModule
                 Dim lbl As Label = CType(ctrl, Label)
                 If lbl.Enabled Then
                     lbl.Visible = False
-                    Dim pt As Point = targetPB.Location
                     Dim rec As Rectangle = lbl.Bounds
                     rec.X = rec.X - targetPB.Location.X
                     rec.Y = rec.Y - targetPB.Location.Y
@@ -365,13 +364,13 @@ Module DataModule
     End Sub
     Public Sub ralmevoPDA_log(ByVal str As String, ByVal CrLf As Integer)
         Dim LogData As String
-        Dim mmm As String = "N"
+        Dim U50_06 As String = "N"
         Try
-            mmm = String_ReturnCe("select U50_06 from U50 where 1=1 ")
+            U50_06 = String_ReturnCe("select U50_06 from U50 where 1=1 ")
         Catch ex As Exception
-            mmm = "N"
+            U50_06 = "N"
         End Try
-        If mmm <> "Y" Then
+        If U50_06 <> "Y" Then
             Exit Sub
         End If
 
