@@ -18,7 +18,7 @@ Public Class KMU705
         U54_02.Focus()
     End Sub
     Public Sub CreateGrid()
-        'Crate DataGrid Style
+        'Create DataGrid Style
         Dim Col0 As New DataGridTextBoxColumn
         Dim Col1 As New DataGridTextBoxColumn
         Dim Col2 As New DataGridTextBoxColumn
