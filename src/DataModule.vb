@@ -244,7 +244,7 @@ Module DataModule
             cmd1.Parameters.Add("@key3", SqlDbType.NVarChar).Value = key3
             cmd1.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         Finally
             conce1.Close()
             conce1.Dispose()

@@ -283,7 +283,7 @@ Public Class KMU703
                 ralmevoPDA_log("缺貨資料上傳失敗", 0)
                 ralmevoPDA_log("***缺貨上傳作業結束***", 2)
                 connect.Close()
-                MsgBox(ex.Message.ToString.Trim)
+                MsgBox(ex.Message.Trim)
                 Exit Sub
             End Try
 
