@@ -432,7 +432,7 @@ Public Class KMU703
             Dim sql As String
             Dim No As Integer
             Dim MyGridSel As DataGridCell
-            ' Column 0 is the del column, and a tap there deletes the line.
+            ' Column 0 is the del column, and a tap there asks to delete the line.
             If Grid1.CurrentCell.ColumnNumber = 0 Then
                 request = New request
                 request.Msg2.Text = "確定要刪除該品項?"
